@@ -283,9 +283,6 @@ Friend Module Declares
     'used to get window text
     Public Declare Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hWnd As Int32, ByVal lpString As String, ByVal cch As Int32) As Int32
 
-    'used to get the Active window
-    Public Declare Function GetActiveWindow Lib "user32" () As Int32
-
     'Returns the theadID of the specified window
     Public Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hWnd As Int32, ByRef lpdwProcessID As Int32) As Int32
 
@@ -346,20 +343,12 @@ Friend Module Declares
     End Structure
 
     ''' <summary>
-    ''' The return is nonzero only when a message was waiting. PM_NOREMOVE leaves the message in the
-    ''' queue and PM_REMOVE takes it out, so the loop can keep running without blocking.
-    ''' </summary>
-    Public Declare Function PeekMessage Lib "user32" Alias "PeekMessageA" (ByRef lpMsg As NativeMessage, ByVal hWnd As Int32, ByVal wMsgFilterMin As Int32, ByVal wMsgFilterMax As Int32, ByVal wRemoveMsg As Int32) As Int32
-
-    ''' <summary>
     ''' This blocks until a message arrives. It returns 0 on WM_QUIT and -1 on error, so loop while
     ''' the result is greater than 0.
     ''' </summary>
     Public Declare Function GetMessage Lib "user32" Alias "GetMessageA" (ByRef lpMsg As NativeMessage, ByVal hWnd As Int32, ByVal wMsgFilterMin As Int32, ByVal wMsgFilterMax As Int32) As Int32
 
-    Public Declare Function TranslateMessage Lib "user32" (ByRef lpMsg As NativeMessage) As Int32
 
-    Public Declare Function DispatchMessage Lib "user32" Alias "DispatchMessageA" (ByRef lpMsg As NativeMessage) As Int32
 
     Public Structure NativeMessage
         Dim hWnd As Int32
@@ -439,15 +428,6 @@ Friend Module Declares
     ''' ranges overlap.
     ''' </summary>
     Public Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal lpvDest As Int32, ByVal lpvSource As Int32, ByVal cbCopy As Int32)
-
-    ''' <summary>
-    ''' Elapsed seconds = (counter2 - counter1) / frequency. With a frequency of 3579545, a
-    ''' difference of 59659 is about 16.67 ms, one 60 Hz frame. The return is 0 if there is no
-    ''' high-resolution counter.
-    ''' </summary>
-    Public Declare Function QueryPerformanceFrequency Lib "kernel32" (ByRef lpFrequency As Long) As Int32
-
-    Public Declare Function QueryPerformanceCounter Lib "kernel32" (ByRef lpPerformanceCount As Long) As Int32
 
     Public Declare Function CreateCompatibleBitmap Lib "gdi32" (ByVal hdc As Int32, ByVal nWidth As Int32, ByVal nHeight As Int32) As Int32
 
@@ -546,12 +526,6 @@ Friend Module Declares
     Public Declare Function GetDIBits Lib "gdi32" (ByVal hdc As Int32, ByVal hBitmap As Int32, ByVal nStartScan As Int32, ByVal nNumScans As Int32, ByRef lpBits As Int32, ByRef lpBI As BITMAPINFO, ByVal wUsage As Int32) As Int32
 
     Public Declare Function SetDIBits Lib "gdi32" (ByVal hdc As Int32, ByVal hBitmap As Int32, ByVal nStartScan As Int32, ByVal nNumScans As Int32, ByRef lpBits As Int32, ByRef lpBI As BITMAPINFO, ByVal wUsage As Int32) As Int32
-
-    ''' <summary>
-    ''' lpBits is passed as the first element of a 16-bit pixel array, so the array must hold the
-    ''' full source rectangle described by lpBitsInfo.
-    ''' </summary>
-    Public Declare Function StretchDIBits Lib "gdi32" (ByVal hdc As Int32, ByVal X As Int32, ByVal Y As Int32, ByVal DX As Int32, ByVal dy As Int32, ByVal SrcX As Int32, ByVal SrcY As Int32, ByVal wSrcWidth As Int32, ByVal wSrcHeight As Int32, ByRef lpBits As Short, ByRef lpBitsInfo As BITMAPINFO, ByVal wUsage As Int32, ByVal dwRop As Int32) As Int32
 
     ''' <summary>
     ''' GetObject fills this for a bitmap handle, with nCount = 4*4 + 2*2 + 4 = 24 bytes.

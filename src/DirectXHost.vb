@@ -11,7 +11,7 @@ Module DirectXHost
     Public key As Key
 
     Public DSound As Microsoft.DirectX.DirectSound.Device
-    Public desc As BufferDescription, descFormat As WaveFormat
+    Public desc As BufferDescription, descFormat As Microsoft.DirectX.DirectSound.WaveFormat
     Public chanel1 As SecondaryBuffer, chanel2 As SecondaryBuffer, chanel3 As SecondaryBuffer
 
     ''' <summary>
@@ -39,7 +39,7 @@ Module DirectXHost
             desc.Height = 600
             primary = New Surface(desc, DDraw)
         Else
-            DDraw.SetCooperativeLevel(Form1.DefInstance.Picture1, Microsoft.DirectX.DirectDraw.CooperativeLevelFlags.Normal)
+            DDraw.SetCooperativeLevel(frmmain.Instance.Picture1, Microsoft.DirectX.DirectDraw.CooperativeLevelFlags.Normal)
             caps.PrimarySurface = True
             caps.OwnGraphics = False
             desc.SurfaceCaps = caps
@@ -83,15 +83,15 @@ Module DirectXHost
     End Sub
     Public Sub initDirectInput()
         DInput = New Microsoft.DirectX.DirectInput.Device(SystemGuid.Keyboard)
-        DInput.SetCooperativeLevel(Form1.DefInstance, Microsoft.DirectX.DirectInput.CooperativeLevelFlags.NonExclusive Or Microsoft.DirectX.DirectInput.CooperativeLevelFlags.Background)
+        DInput.SetCooperativeLevel(frmmain.Instance, Microsoft.DirectX.DirectInput.CooperativeLevelFlags.NonExclusive Or Microsoft.DirectX.DirectInput.CooperativeLevelFlags.Background)
         DInput.Acquire()
 
     End Sub
     Public Sub CheckKeys()
         Dim ho As Byte
-        ' Keys are polled only while Form1 is the active window; otherwise no KeyDown or KeyUp
+        ' Keys are polled only while frmmain is the active window; otherwise no KeyDown or KeyUp
         ' fires.
-        If GetActiveWindow = Form1.DefInstance.Handle.ToInt32 Then
+        If GetActiveWindow = frmmain.Instance.Handle.ToInt32 Then
             Try
                 kstate = DInput.GetCurrentKeyboardState
                 For key = 0 To 255
@@ -118,7 +118,7 @@ Module DirectXHost
     End Sub
     Public Sub InitDirectSound()
         DSound = New Microsoft.DirectX.DirectSound.Device()
-        DSound.SetCooperativeLevel(Form1.DefInstance, Microsoft.DirectX.DirectSound.CooperativeLevel.Normal)
+        DSound.SetCooperativeLevel(frmmain.Instance, Microsoft.DirectX.DirectSound.CooperativeLevel.Normal)
 
         descFormat.FormatTag = WaveFormatTag.Pcm
         descFormat.Channels = 1

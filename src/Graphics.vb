@@ -46,7 +46,7 @@ Module Graphics
         DirectXHost.backbuffer.ReleaseDc(desthdc)
         ' DoNotWait with Async keeps the copy to the window rectangle from blocking on a busy
         ' blitter.
-        DirectXHost.primary.Draw(Form1.DefInstance.getrect(), DirectXHost.backbuffer, Microsoft.DirectX.DirectDraw.DrawFlags.DoNotWait Or Microsoft.DirectX.DirectDraw.DrawFlags.Async)
+        DirectXHost.primary.Draw(frmmain.Instance.getrect(), DirectXHost.backbuffer, Microsoft.DirectX.DirectDraw.DrawFlags.DoNotWait Or Microsoft.DirectX.DirectDraw.DrawFlags.Async)
         ' SkipFrame is cleared only once a frame has been presented.
         SkipFrame = False
         If LowFramePending Then

@@ -12,16 +12,16 @@ Module modLink
 				Exit Sub
 			Else
 				l = 3
-				SaveSetting("BasicBoy", "link", "LID2", CStr(Form1.DefInstance.Handle.ToInt32))
+				SaveSetting("BasicBoy", "link", "LID2", CStr(frmmain.Instance.Handle.ToInt32))
 				LinkState = 3
 			End If
 		ElseIf (l And 2) <> 0 Then
 			l = 3
-			SaveSetting("BasicBoy", "link", "LID1", CStr(Form1.DefInstance.Handle.ToInt32))
+			SaveSetting("BasicBoy", "link", "LID1", CStr(frmmain.Instance.Handle.ToInt32))
 			LinkState = 2
 		Else
 			l = 1
-			SaveSetting("BasicBoy", "link", "LID1", CStr(Form1.DefInstance.Handle.ToInt32))
+			SaveSetting("BasicBoy", "link", "LID1", CStr(frmmain.Instance.Handle.ToInt32))
 			LinkState = 2
 		End If
 		SaveSetting("BasicBoy", "link", "COP", CStr(l))

@@ -1,0 +1,5 @@
+Module Startup
+    Public Sub Main()
+        Application.Run(frmmain.Instance)
+    End Sub
+End Module
