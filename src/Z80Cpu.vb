@@ -450,8 +450,8 @@ Module Z80Cpu
     End Sub
 
     ''' <summary>
-    ''' Fills CpuCycleTable with one cost per opcode. Every entry is reassigned before scaling, so
-    ''' calling this twice does not multiply the values by 16.
+    ''' Fills CpuCycleTable with one cost per opcode, and the bit masks BITT and SETT. Every entry
+    ''' is reassigned before scaling, so calling this twice does not multiply the values by 16.
     ''' </summary>
     Sub InitCPU()
         CpuCycleTable(0) = 1
@@ -719,6 +719,13 @@ Module Z80Cpu
         ' and all line thresholds. Example: &HCD (CALL) is written as 6 and stored as 24.
         For Index = 0 To 255
             CpuCycleTable(Index) *= 4
+        Next Index
+
+        ' The CB-prefixed BIT, SET and RES instructions look up their bit at (opcode And &H38),
+        ' which is the bit number times 8: BITT holds the bit's mask and SETT all the others.
+        For Index = 0 To 7
+            BITT(Index * 8) = 1 << Index
+            SETT(Index * 8) = 255 - BITT(Index * 8)
         Next Index
 
     End Sub
