@@ -67,8 +67,9 @@ Public Class frmmain
     End Sub
 
     Private Sub frmmain_FormClosed(ByVal sender As System.Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
-        ' The emulation loop runs inside this window's handlers, so it ends with the window.
-        bCpuRun = False
+        ' The emulation loop runs inside this window's handlers, and the message loop beneath
+        ' them may not learn that the window closed, so the program ends here.
+        End
     End Sub
 
     ''' <summary>
@@ -150,6 +151,9 @@ Public Class frmmain
 
     Private Sub KeysItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles KeysItem.Click
         JoyConfigForm.Instance.confkeys()
+        ' The hidden key window keeps the keyboard focus, and the game's keys are read only while
+        ' this window has it.
+        Focus()
     End Sub
 
     Private Sub DebugWindowItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DebugWindowItem.Click
