@@ -100,7 +100,8 @@ Friend Class frmCheat
 		
 		On Error Resume Next
 		
-		' Room for 100000 matches; it is trimmed to the real count after the search.
+		' Room for 100000 matches, and no more are kept; it is trimmed to the real count after the
+		' search.
 		ReDim tcheats(99999)
 		s = cmbsiz.SelectedIndex()
 		
@@ -116,7 +117,7 @@ Friend Class frmCheat
 		If s = 0 Then
 			For j = 0 To 7 'all ram banks
 				For i = LBound(RAM) To UBound(RAM) 'search at all addresses
-					If RAM(i)(j) = val_Renamed(0) Then
+					If RAM(i)(j) = val_Renamed(0) And c <= UBound(tcheats) Then
 						' the value is find so add it to the list
 						tcheats(c).Address = i
 						ReDim tcheats(c).Val_Renamed(3)
@@ -132,7 +133,7 @@ Friend Class frmCheat
 				For i = LBound(RAM) To UBound(RAM) Step 2 'search at all addresses
 					' Two-byte values are stored high byte first: 300 searches for 1 at address i
 					' and 44 at i+1. Only even addresses are tried.
-					If RAM(i)(j) = val_Renamed(1) And RAM(i + 1)(j) = val_Renamed(0) Then
+					If RAM(i)(j) = val_Renamed(1) And RAM(i + 1)(j) = val_Renamed(0) And c <= UBound(tcheats) Then
 						' the value is find so add it to the list
 						tcheats(c).Address = i
 						ReDim tcheats(c).Val_Renamed(3)
@@ -197,14 +198,18 @@ Friend Class frmCheat
 		Dim i As Integer
 		
 		list.Items.Clear()
+		' One layout of the list for all its lines, not one for each: Add, unlike Insert, waits for
+		' EndUpdate.
+		list.BeginUpdate()
 		For i = 0 To UBound(cheats)
 			If cheats(i).Size = 0 Then
-				list.Items.Insert(i, cheats(i).Address & "," & cheats(i).Bank & " :" & cheats(i).Val_Renamed(0))
+				list.Items.Add(cheats(i).Address & "," & cheats(i).Bank & " :" & cheats(i).Val_Renamed(0))
 			Else
-				list.Items.Insert(i, cheats(i).Address & "," & cheats(i).Bank & ":" & cheats(i).Val_Renamed(0) * 256 + cheats(i).Val_Renamed(1))
+				list.Items.Add(cheats(i).Address & "," & cheats(i).Bank & ":" & cheats(i).Val_Renamed(0) * 256 + cheats(i).Val_Renamed(1))
 			End If
 			list.SetSelected(i, cheats(i).Frozen)
 		Next 
+		list.EndUpdate()
 	End Sub
 	
 	Private Sub lstAdr_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstAdr.DoubleClick
