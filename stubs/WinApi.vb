@@ -60,7 +60,9 @@ Friend Module WinApi
         For Row = 0 To wSrcHeight - 1
             For Column = 0 To wSrcWidth - 1
                 Color = Unsafe.Add(lpBits, (SrcY + Row) * Width + SrcX + Column)
-                Pixels(Row * wSrcWidth + Column) = &HFF000000 Or ((Color And &H7C00) << 9) Or ((Color And &H3E0) << 6) Or ((Color And &H1F) << 3)
+                ' Each five bits become eight, its top three repeated below it: 31 gives 255.
+                Color = ((Color And &H7C00) << 9) Or ((Color And &H3E0) << 6) Or ((Color And &H1F) << 3)
+                Pixels(Row * wSrcWidth + Column) = &HFF000000 Or Color Or ((Color >> 5) And &H70707)
             Next
         Next
         Dim Bits As BitmapData = Target.Picture.LockBits(New Rectangle(X, Y, wSrcWidth, wSrcHeight), ImageLockMode.WriteOnly, PixelFormat.Format32bppArgb)

@@ -1,0 +1,140 @@
+Imports System.Reflection
+
+''' <summary>
+''' The Cheat Codes window with a game running.
+''' </summary>
+Public Class CheatTests
+
+    ' C000, C001 and C002 hold 5A. Some frames later C001 becomes 77, and from then on C002 counts
+    ' the frames.
+    Private Shared ReadOnly Code() As Byte = {
+        &H3E, &H5A, &HEA, &H0, &HC0, &HEA, &H1, &HC0, &HEA, &H2, &HC0,
+        &H1, &HFF, &HFF, &HB, &H78, &HB1, &H20, &HFB,   ' LD BC,FFFF : DEC BC until 0
+        &H3E, &H77, &HEA, &H1, &HC0,
+        &HF0, &H44, &HFE, &H90, &H20, &HFA,             ' wait for line 144
+        &H21, &H2, &HC0, &H34,                          ' INC (C002)
+        &HF0, &H44, &HFE, &H90, &H28, &HFA,             ' wait for another line
+        &H18, &HEE}
+
+    Private Shared Function OpenWindow() As frmCheat
+        Play(Rom(Code), 2)
+        frmmain.Instance.CheatCodesItem.PerformClick()
+        Return frmCheat.DefInstance
+    End Function
+
+    Private Shared Sub Find(ByVal Window As frmCheat, ByVal Size As Integer, ByVal Value As String, Optional ByVal Again As Boolean = False)
+        Window.cmbsiz.SelectedIndex = Size
+        Window.txtVal.Text = Value
+        If Again Then Window.Rescmd.PerformClick() Else Window.cmdFind.PerformClick()
+    End Sub
+
+    ' A double-click on a found entry.
+    Private Shared Sub Choose(ByVal Window As frmCheat, ByVal Entry As String)
+        Window.lsttm.SelectedIndex = Window.lsttm.Items.IndexOf(Entry)
+        GetType(frmCheat).GetMethod("lsttm_DoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Window, {Window.lsttm, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Lines(ByVal List As ListBox) As String()
+        Return List.Items.Cast(Of Object).Select(Function(Item) CStr(Item)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub FindThenResumeKeepOnlyTheAddressesThatStillHoldTheValue()
+        OnUi(Sub()
+                 Dim Window As frmCheat = OpenWindow()
+                 Try
+                     Find(Window, 0, "90")
+                     Assert.Superset(New HashSet(Of String)({"49152,0 :90", "49153,0 :90", "49154,0 :90"}), New HashSet(Of String)(Lines(Window.lsttm)))
+                     RunOn(30)
+                     Find(Window, 0, "90", Again:=True)
+                     Assert.Contains("49152,0 :90", Lines(Window.lsttm))
+                     Assert.DoesNotContain("49153,0 :90", Lines(Window.lsttm))
+                     Assert.DoesNotContain("49154,0 :90", Lines(Window.lsttm))
+                 Finally
+                     Window.Close()
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyValueBoxIsSurvived()
+        OnUi(Sub()
+                 Dim Window As frmCheat = OpenWindow()
+                 Try
+                     Find(Window, 0, "")
+                     ' Value 0 matches more than the 100000 that the search keeps.
+                     Assert.Equal(100000, Window.lsttm.Items.Count)
+                     Dim Found As Array = GetType(frmCheat).GetField("tcheats", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Window)
+                     Assert.Equal(100000, Found.Length)
+                 Finally
+                     Window.Close()
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ASavedListLoadsBackTheSame()
+        Dim Path As String = IO.Path.GetTempFileName()
+        OnUi(Sub()
+                 Dim Window As frmCheat = OpenWindow()
+                 Dim Chooser As clsDialog = Dialog
+                 Try
+                     Find(Window, 0, "90")
+                     Choose(Window, "49152,0 :90")
+                     Find(Window, 1, "23130")
+                     Choose(Window, "49152,0:23130")
+                     Dim Saved() As String = Lines(Window.lstAdr)
+                     Assert.Equal({"49152,0 :90", "49152,0:23130"}, Saved)
+
+                     Dialog = New ChosenFile(Path)
+                     Window.cmdSav.PerformClick()
+                     Window.cmdNew.PerformClick()
+                     Assert.Empty(Lines(Window.lstAdr))
+                     Window.cmdLod.PerformClick()
+                     Assert.Equal(Saved, Lines(Window.lstAdr))
+                 Finally
+                     Dialog = Chooser
+                     Window.Close()
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UseCheatsHoldsTheValueWhileTheGameChangesIt()
+        OnUi(Sub()
+                 Dim Window As frmCheat = OpenWindow()
+                 Try
+                     Find(Window, 0, "90")
+                     Choose(Window, "49154,0 :90")
+                     Window.chkck.CheckState = CheckState.Checked
+                     RunOn(30)
+                     Assert.Equal(&H5A, RAM(&HC002)(0))
+                     Window.chkck.CheckState = CheckState.Unchecked
+                     RunOn(3)
+                     Assert.True(RAM(&HC002)(0) > &H5A)
+                 Finally
+                     Window.Close()
+                 End Try
+             End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The file that the user chooses in the open and save dialogs.
+    ''' </summary>
+    Private Class ChosenFile
+        Inherits clsDialog
+        Private ReadOnly Path As String
+
+        Public Sub New(ByVal Path As String)
+            Me.Path = Path
+        End Sub
+
+        Public Overrides Function ShowOpen(ByVal Owner As Integer, ByVal Title As String, ByVal StartName As String, ByVal Filter As String) As String
+            Return Path
+        End Function
+
+        Public Overrides Function ShowSave(ByVal Owner As Integer, ByVal Title As String, ByVal StartName As String, ByVal Filter As String, ByVal DefaultExt As String) As String
+            Return Path
+        End Function
+    End Class
+End Class
