@@ -204,19 +204,13 @@ Module Memory
                 BackgroundAutoInc = (value And &H80) <> 0
                 RAM(address)(0) = value
             Case &HFF69
-                SetPaletteByte(BackgroundPalette, BackgroundPaletteIndex, value)
-                If BackgroundAutoInc Then BackgroundPaletteIndex = (BackgroundPaletteIndex + 1) And &H3F
-                RAM(&HFF68)(0) = (RAM(&HFF68)(0) And &H80) Or BackgroundPaletteIndex
-                RAM(address)(0) = value
+                SetPaletteByte(BackgroundPalette, BackgroundPaletteIndex, BackgroundAutoInc, address, value)
             Case &HFF6A
                 ObjectPaletteIndex = value And &H3F
                 ObjectAutoInc = (value And &H80) <> 0
                 RAM(address)(0) = value
             Case &HFF6B
-                SetPaletteByte(ObjectPalette, ObjectPaletteIndex, value)
-                If ObjectAutoInc Then ObjectPaletteIndex = (ObjectPaletteIndex + 1) And &H3F
-                RAM(&HFF6A)(0) = (RAM(&HFF6A)(0) And &H80) Or ObjectPaletteIndex
-                RAM(address)(0) = value
+                SetPaletteByte(ObjectPalette, ObjectPaletteIndex, ObjectAutoInc, address, value)
             Case &HFF70
                 ' Work RAM bank 0 means bank 1.
                 wRamB = value And 7
@@ -228,10 +222,11 @@ Module Memory
     End Sub
 
     ''' <summary>
-    ''' A colour palette byte at Index (0 to 63): eight palettes of four colours, two bytes each,
-    ''' low byte first, 15 bits of colour.
+    ''' A colour palette byte, written to the data register at address, at Index (0 to 63): eight
+    ''' palettes of four colours, two bytes each, low byte first, 15 bits of colour. With AutoInc
+    ''' the index moves on, as the index register before address reads.
     ''' </summary>
-    Private Sub SetPaletteByte(ByRef Palette(,) As Short, ByVal Index As Integer, ByVal value As Integer)
+    Private Sub SetPaletteByte(ByRef Palette(,) As Short, ByRef Index As Integer, ByVal AutoInc As Boolean, ByVal address As Integer, ByVal value As Integer)
         Dim Colour As Integer = Palette(Index \ 8, (Index \ 2) And 3)
         If Index And 1 Then
             Colour = (Colour And &HFF) Or ((value And &H7F) * 256)
@@ -239,6 +234,9 @@ Module Memory
             Colour = (Colour And &H7F00) Or value
         End If
         Palette(Index \ 8, (Index \ 2) And 3) = Colour
+        If AutoInc Then Index = (Index + 1) And &H3F
+        RAM(address - 1)(0) = (RAM(address - 1)(0) And &H80) Or Index
+        RAM(address)(0) = value
     End Sub
 
     ''' <summary>

@@ -16,11 +16,19 @@ Public Class CheatTests
         &HF0, &H44, &HFE, &H90, &H28, &HFA,             ' wait for another line
         &H18, &HEE}
 
-    Private Shared Function OpenWindow() As frmCheat
-        Play(Rom(Code), 2)
-        frmmain.Instance.CheatCodesItem.PerformClick()
-        Return frmCheat.DefInstance
-    End Function
+    ' The window opened from the menu while the game runs, closed after Body.
+    Private Shared Sub WithWindow(ByVal Body As Action(Of frmCheat))
+        OnUi(Sub()
+                 Play(Rom(Code), 2)
+                 frmmain.Instance.CheatCodesItem.PerformClick()
+                 Dim Window As frmCheat = frmCheat.DefInstance
+                 Try
+                     Body(Window)
+                 Finally
+                     Window.Close()
+                 End Try
+             End Sub)
+    End Sub
 
     Private Shared Sub Find(ByVal Window As frmCheat, ByVal Size As Integer, ByVal Value As String, Optional ByVal Again As Boolean = False)
         Window.cmbsiz.SelectedIndex = Size
@@ -40,82 +48,65 @@ Public Class CheatTests
 
     <Fact>
     Public Sub FindThenResumeKeepOnlyTheAddressesThatStillHoldTheValue()
-        OnUi(Sub()
-                 Dim Window As frmCheat = OpenWindow()
-                 Try
-                     Find(Window, 0, "90")
-                     Assert.Superset(New HashSet(Of String)({"49152,0 :90", "49153,0 :90", "49154,0 :90"}), New HashSet(Of String)(Lines(Window.lsttm)))
-                     RunOn(30)
-                     Find(Window, 0, "90", Again:=True)
-                     Assert.Contains("49152,0 :90", Lines(Window.lsttm))
-                     Assert.DoesNotContain("49153,0 :90", Lines(Window.lsttm))
-                     Assert.DoesNotContain("49154,0 :90", Lines(Window.lsttm))
-                 Finally
-                     Window.Close()
-                 End Try
-             End Sub)
+        WithWindow(Sub(Window)
+                       Find(Window, 0, "90")
+                       Assert.Superset(New HashSet(Of String)({"49152,0 :90", "49153,0 :90", "49154,0 :90"}), New HashSet(Of String)(Lines(Window.lsttm)))
+                       RunOn(30)
+                       Find(Window, 0, "90", Again:=True)
+                       Assert.Contains("49152,0 :90", Lines(Window.lsttm))
+                       Assert.DoesNotContain("49153,0 :90", Lines(Window.lsttm))
+                       Assert.DoesNotContain("49154,0 :90", Lines(Window.lsttm))
+                   End Sub)
     End Sub
 
     <Fact>
     Public Sub AnEmptyValueBoxIsSurvived()
-        OnUi(Sub()
-                 Dim Window As frmCheat = OpenWindow()
-                 Try
-                     Find(Window, 0, "")
-                     ' Value 0 matches more than the 100000 that the search keeps.
-                     Assert.Equal(100000, Window.lsttm.Items.Count)
-                     Dim Found As Array = GetType(frmCheat).GetField("tcheats", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Window)
-                     Assert.Equal(100000, Found.Length)
-                 Finally
-                     Window.Close()
-                 End Try
-             End Sub)
+        WithWindow(Sub(Window)
+                       Find(Window, 0, "")
+                       ' Value 0 matches more than the 100000 that the search keeps.
+                       Assert.Equal(100000, Window.lsttm.Items.Count)
+                       Dim Found As Array = GetType(frmCheat).GetField("tcheats", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Window)
+                       Assert.Equal(100000, Found.Length)
+                   End Sub)
     End Sub
 
     <Fact>
     Public Sub ASavedListLoadsBackTheSame()
         Dim Path As String = IO.Path.GetTempFileName()
-        OnUi(Sub()
-                 Dim Window As frmCheat = OpenWindow()
-                 Dim Chooser As clsDialog = Dialog
-                 Try
-                     Find(Window, 0, "90")
-                     Choose(Window, "49152,0 :90")
-                     Find(Window, 1, "23130")
-                     Choose(Window, "49152,0:23130")
-                     Dim Saved() As String = Lines(Window.lstAdr)
-                     Assert.Equal({"49152,0 :90", "49152,0:23130"}, Saved)
+        Dim Chooser As clsDialog = Dialog
+        WithWindow(Sub(Window)
+                       Find(Window, 0, "90")
+                       Choose(Window, "49152,0 :90")
+                       Find(Window, 1, "23130")
+                       Choose(Window, "49152,0:23130")
+                       Dim Saved() As String = Lines(Window.lstAdr)
+                       Assert.Equal({"49152,0 :90", "49152,0:23130"}, Saved)
 
-                     Dialog = New ChosenFile(Path)
-                     Window.cmdSav.PerformClick()
-                     Window.cmdNew.PerformClick()
-                     Assert.Empty(Lines(Window.lstAdr))
-                     Window.cmdLod.PerformClick()
-                     Assert.Equal(Saved, Lines(Window.lstAdr))
-                 Finally
-                     Dialog = Chooser
-                     Window.Close()
-                 End Try
-             End Sub)
+                       Dialog = New ChosenFile(Path)
+                       Try
+                           Window.cmdSav.PerformClick()
+                           Window.cmdNew.PerformClick()
+                           Assert.Empty(Lines(Window.lstAdr))
+                           Window.cmdLod.PerformClick()
+                           Assert.Equal(Saved, Lines(Window.lstAdr))
+                       Finally
+                           Dialog = Chooser
+                       End Try
+                   End Sub)
     End Sub
 
     <Fact>
     Public Sub UseCheatsHoldsTheValueWhileTheGameChangesIt()
-        OnUi(Sub()
-                 Dim Window As frmCheat = OpenWindow()
-                 Try
-                     Find(Window, 0, "90")
-                     Choose(Window, "49154,0 :90")
-                     Window.chkck.CheckState = CheckState.Checked
-                     RunOn(30)
-                     Assert.Equal(&H5A, RAM(&HC002)(0))
-                     Window.chkck.CheckState = CheckState.Unchecked
-                     RunOn(3)
-                     Assert.True(RAM(&HC002)(0) > &H5A)
-                 Finally
-                     Window.Close()
-                 End Try
-             End Sub)
+        WithWindow(Sub(Window)
+                       Find(Window, 0, "90")
+                       Choose(Window, "49154,0 :90")
+                       Window.chkck.CheckState = CheckState.Checked
+                       RunOn(30)
+                       Assert.Equal(&H5A, RAM(&HC002)(0))
+                       Window.chkck.CheckState = CheckState.Unchecked
+                       RunOn(3)
+                       Assert.True(RAM(&HC002)(0) > &H5A)
+                   End Sub)
     End Sub
 
     ''' <summary>

@@ -31,6 +31,16 @@ Public Class MemoryTests
              End Sub)
     End Sub
 
+    ' A colour cartridge, with Emulate GBC on.
+    Private Shared Sub PlayInColour(ByVal Code() As Byte)
+        frmmain.Instance.EmulateGbcItem.Checked = True
+        Try
+            Play(Rom(Code, GbcFlag:=&H80))
+        Finally
+            frmmain.Instance.EmulateGbcItem.Checked = False
+        End Try
+    End Sub
+
     Public Shared Sub Fill(ByVal Screen(,) As Short, ByVal Value As Short)
         For y As Integer = 0 To 143
             For x As Integer = 0 To 159
@@ -89,12 +99,7 @@ Public Class MemoryTests
             &H3E, &H91, &HE0, &H40,                         ' LCD on
             &H18, &HFE}
         OnUi(Sub()
-                 frmmain.Instance.EmulateGbcItem.Checked = True
-                 Try
-                     Play(Rom(Code, GbcFlag:=&H80))
-                 Finally
-                     frmmain.Instance.EmulateGbcItem.Checked = False
-                 End Try
+                 PlayInColour(Code)
                  Assert.Equal(1, RAM(&H9800)(1))
                  Assert.Equal(&H1FS, BackgroundPalette(0, 0))
                  Assert.Equal(GbcPalette(&H3E0), vram(0, 0))
@@ -115,12 +120,7 @@ Public Class MemoryTests
             &H3E, &H91, &HE0, &H40,             ' LCD on
             &H18, &HFE}
         OnUi(Sub()
-                 frmmain.Instance.EmulateGbcItem.Checked = True
-                 Try
-                     Play(Rom(Code, GbcFlag:=&H80))
-                 Finally
-                     frmmain.Instance.EmulateGbcItem.Checked = False
-                 End Try
+                 PlayInColour(Code)
                  For i As Integer = 0 To 15
                      Assert.Equal(CInt(Code(i)), RAM(&H8000 + i)(0))
                  Next
@@ -144,12 +144,7 @@ Public Class MemoryTests
             &H3E, &H1, &HE0, &H4D, &H10, &H0,                       ' speed switch: STOP
             &H18, &HFE}
         OnUi(Sub()
-                 frmmain.Instance.EmulateGbcItem.Checked = True
-                 Try
-                     Play(Rom(Code, GbcFlag:=&H80))
-                 Finally
-                     frmmain.Instance.EmulateGbcItem.Checked = False
-                 End Try
+                 PlayInColour(Code)
                  Assert.Equal(&H22, RAM(&HD000)(2))
                  Assert.Equal(&H11, RAM(&HD000)(1))
                  Assert.Equal(&H33, RAM(&HC001)(0))
