@@ -37,6 +37,7 @@ Public Class JoypadTests
     Public Sub AKeyChosenInTheKeyWindowIsSavedAndMappedAfterTheSettingsAreReadBack()
         OnUi(Sub()
                  Dim Saved As String = GetSetting("GBE", "Joy", "ab", "")
+                 Play(Rom(ReadPad), 1)
                  Dim Window As JoyConfigForm = JoyConfigForm.Instance
                  ' The user's steps while the key window waits: the A slot, the C key, Close.
                  Dim Script As New Queue(Of Action)
@@ -52,13 +53,20 @@ Public Class JoypadTests
                      Assert.Equal("C", Window.KeyButtons(4).Text)
                      Assert.Equal("46", GetSetting("GBE", "Joy", "ab", ""))
 
+                     ' Back in the game, C is button A...
+                     KeyMessage(Keys.C, False)
+                     CheckKeys()
+                     joyval2 = 0
+                     KeyMessage(Keys.C, True)
+                     CheckKeys()
+                     Assert.Equal(1, joyval2)
+                     KeyMessage(Keys.C, False)
+                     CheckKeys()
+                     Assert.Equal(0, joyval2)
+                     ' ... and still after the settings are read back at the next start.
                      ButtonA = 0
                      ReadKeys()
                      Assert.Equal(46, ButtonA)
-                     joyval2 = 0
-                     KeyDown(46)
-                     Assert.Equal(1, joyval2)
-                     KeyUp(46)
                  Finally
                      KeyMessage(Keys.C, False)
                      If Saved = "" Then DeleteSetting("GBE", "Joy", "ab") Else SaveSetting("GBE", "Joy", "ab", Saved)
