@@ -40,6 +40,11 @@ Public Class SoundTests
                       Assert.True(chanel1.Status.Playing)
                       ' Duty 50%, volume 15: 128 plus or minus 120.
                       Assert.Equal(New Byte() {248, 248, 248, 8, 8, 8, 8, 248}, Samples(chanel1, 8))
+                      ' Emulate Sound off silences it.
+                      frmmain.Instance.EmulateSoundItem.PerformClick()
+                      Assert.False(TestMode)
+                      Assert.Equal(New Byte(7) {}, Samples(chanel1, 8))
+                      frmmain.Instance.EmulateSoundItem.PerformClick()
                   End Sub)
     End Sub
 
