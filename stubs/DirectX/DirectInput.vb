@@ -113,9 +113,7 @@ Namespace Microsoft.DirectX.DirectInput
     End Enum
 
     Public Enum CooperativeLevelFlags
-        Exclusive = 1
         NonExclusive = 2
-        Foreground = 4
         Background = 8
     End Enum
 

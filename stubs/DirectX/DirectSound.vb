@@ -18,7 +18,6 @@ Namespace Microsoft.DirectX.DirectSound
     End Enum
 
     Public Enum BufferPlayFlags
-        [Default] = 0
         Looping = 1
     End Enum
 
@@ -51,7 +50,6 @@ Namespace Microsoft.DirectX.DirectSound
 
     Public Structure BufferStatus
         Public Playing As Boolean
-        Public Looping As Boolean
     End Structure
 
     Public Class SecondaryBuffer
@@ -87,7 +85,6 @@ Namespace Microsoft.DirectX.DirectSound
 
         Public Sub Play(ByVal Priority As Integer, ByVal Flags As BufferPlayFlags)
             State.Playing = True
-            State.Looping = (Flags And BufferPlayFlags.Looping) <> 0
         End Sub
     End Class
 End Namespace
