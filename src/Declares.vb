@@ -67,11 +67,11 @@ Friend Module Declares
 
     Public Declare Function waveOutClose Lib "winmm.dll" (ByVal hWaveIn As Int32) As Int32
 
-    Public Declare Function waveOutGetDevCaps Lib "winmm.dll" Alias "waveInGetDevCapsA" (ByVal uDeviceID As Int32, ByRef lpCaps As WAVEINCAPS, ByVal uSize As Int32) As Int32
+    Public Declare Function waveOutGetDevCaps Lib "winmm.dll" Alias "waveOutGetDevCapsA" (ByVal uDeviceID As Int32, ByRef lpCaps As WAVEINCAPS, ByVal uSize As Int32) As Int32
 
     Public Declare Function waveOutGetNumDevs Lib "winmm.dll" () As Int32
 
-    Public Declare Function waveOutGetErrorText Lib "winmm.dll" Alias "waveInGetErrorTextA" (ByVal err_Renamed As Int32, ByVal lpText As String, ByVal uSize As Int32) As Int32
+    Public Declare Function waveOutGetErrorText Lib "winmm.dll" Alias "waveOutGetErrorTextA" (ByVal err_Renamed As Int32, ByVal lpText As String, ByVal uSize As Int32) As Int32
 
     Public Declare Function waveOutWrite Lib "winmm.dll" (ByVal hWaveOut As Int32, ByRef lpWaveOutHdr As WAVEHDR, ByVal uSize As Int32) As Int32
 

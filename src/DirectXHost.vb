@@ -144,15 +144,16 @@ Module DirectXHost
     End Sub
     ''' <summary>
     ''' An 8-byte looping buffer played at freq*8 samples per second repeats freq times a second.
-    ''' For example, freq 440 plays at 3520 Hz and gives a 440 Hz cycle.
+    ''' For example, freq 440 plays at 3520 Hz and gives a 440 Hz cycle. The rate is held at
+    ''' 100000, the most that a buffer takes.
     ''' </summary>
     Public Sub writeBuffer1(ByRef data() As Byte, ByVal freq As Double)
-        chanel1.Frequency = freq * 8
+        chanel1.Frequency = Math.Min(freq * 8, 100000)
         chanel1.Write(0, data, LockFlag.None)
         If Not chanel1.Status.Playing Then chanel1.Play(0, BufferPlayFlags.Looping)
     End Sub
     Public Sub writeBuffer2(ByRef data() As Byte, ByVal freq As Double)
-        chanel2.Frequency = freq * 8
+        chanel2.Frequency = Math.Min(freq * 8, 100000)
         chanel2.Write(0, data, LockFlag.None)
         If Not chanel2.Status.Playing Then chanel2.Play(0, BufferPlayFlags.Looping)
     End Sub

@@ -846,8 +846,9 @@ Module Graphics
         Dim shot(159, 143) As Short
 Fname:
         Dim fx, fy As Integer
-        ' "/" is removed from the title so it cannot split the path.
-        fn = Application.StartupPath & "\" & Replace(rominfo.Title, "/", "") & " - " & t & ".bmp"
+        ' What a file name cannot hold is removed from the title, so it can neither split the
+        ' path nor fail the save.
+        fn = Application.StartupPath & "\" & String.Join("", rominfo.Title.Split("\/:*?""<>|".ToCharArray())) & " - " & t & ".bmp"
         If Not fileexist(fn) Then
             FileOpen(1, fn, OpenMode.Binary)
             FilePut(1, BitmapHeader)

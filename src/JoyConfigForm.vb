@@ -134,10 +134,12 @@ Public Class JoyConfigForm
             kstate = DInput.GetCurrentKeyboardState()
             For key = 0 To 255
                 ' Only a key not already marked in kOldstate calls ckeydown, so a held key assigns
-                ' a slot once instead of on every poll.
+                ' a slot once instead of on every poll; its release clears the mark.
                 If Not kOldstate(key) And kstate(key) Then
                     ckeydown(key)
                     kOldstate(key) = True
+                ElseIf kOldstate(key) And Not kstate(key) Then
+                    kOldstate(key) = False
                 End If
             Next key
         Catch

@@ -1772,23 +1772,23 @@ Module Z80Cpu
 
             Case &HF8 'LD HL,SP+*
                 ' A byte above 127 is a negative offset, so &HFE becomes -2. The sum is masked to
-                ' 16 bits. Carry is set exactly when StackPointer is greater than the result.
-                ' Half-carry comes from bit 12 of StackPointer Xor offset Xor result. Z and N
-                ' always end clear. Example: StackPointer &H1000 with offset -2 gives &H0FFE and
-                ' sets C.
+                ' 16 bits. Carry and half-carry are the carries out of bits 7 and 3 of the low
+                ' byte, bits 8 and 4 of StackPointer Xor offset Xor result. Z and N always end
+                ' clear. Example: StackPointer &H1000 with offset -2 gives &H0FFE and clears C
+                ' and H.
                 memptr = pb()
                 If memptr > 127 Then memptr -= 256
                 ' memval now holds the 16-bit result, not the opcode. Nothing after this Select
                 ' reads it as an opcode.
                 memval = ((StackPointer + memptr) And &HFFFF)
                 If memptr >= 0 Then
-                    setC(StackPointer > memval)
-                    setH(((StackPointer Xor memptr Xor memval) And &H1000) > 0)
+                    setC(((StackPointer Xor memptr Xor memval) And &H100) > 0)
+                    setH(((StackPointer Xor memptr Xor memval) And &H10) > 0)
                     RegH = memval \ 256
                     RegL = memval And &HFF
                 Else
-                    setC(StackPointer > memval)
-                    setH(((StackPointer Xor memptr Xor memval) And &H1000) > 0)
+                    setC(((StackPointer Xor memptr Xor memval) And &H100) > 0)
+                    setH(((StackPointer Xor memptr Xor memval) And &H10) > 0)
                     RegH = memval \ 256
                     RegL = memval And &HFF
                 End If
@@ -1900,13 +1900,13 @@ Module Z80Cpu
                                         ' not change which branch runs.
                                         memval = ((StackPointer + memptr) And &HFFFF)
                                         If memptr >= 0 Then
-                                            setC(StackPointer > memval)
-                                            setH(((StackPointer Xor memptr Xor memval) And &H1000) > 0)
+                                            setC(((StackPointer Xor memptr Xor memval) And &H100) > 0)
+                                            setH(((StackPointer Xor memptr Xor memval) And &H10) > 0)
                                             RegH = memval \ 256
                                             RegL = memval And &HFF
                                         Else
-                                            setC(StackPointer > memval)
-                                            setH(((StackPointer Xor memptr Xor memval) And &H1000) > 0)
+                                            setC(((StackPointer Xor memptr Xor memval) And &H100) > 0)
+                                            setH(((StackPointer Xor memptr Xor memval) And &H10) > 0)
                                             RegH = memval \ 256
                                             RegL = memval And &HFF
                                         End If

@@ -71,8 +71,8 @@ Friend Class frmCheat
 		' change the value at the receive address
 		On Error GoTo 1
 		
-		' give the new address
-		cheats(lstAdr.SelectedIndex).Address = Val(InputBox("Give a new address (old was " & CInt(cheats(lstAdr.SelectedIndex).Address) & " ) ", "Cheats", ""))
+		' give the new address; Cancel or an empty answer fails the conversion and keeps the old one
+		cheats(lstAdr.SelectedIndex).Address = CInt(InputBox("Give a new address (old was " & CInt(cheats(lstAdr.SelectedIndex).Address) & " ) ", "Cheats", ""))
 		
 		' update lists
 		Call UpdateList(Me.lstAdr, cheats)
@@ -82,9 +82,12 @@ Friend Class frmCheat
 	Private Sub cmdCopy_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCopy.Click
 		' copy the value in a new cheats
 		On Error GoTo 1
-		' With an empty list or no selection the error jumps to the end.
+		' With no selection nothing is copied.
+		If lstAdr.SelectedIndex < 0 Then Exit Sub
 		ReDim Preserve cheats(UBound(cheats) + 1)
 		cheats(UBound(cheats)) = cheats(lstAdr.SelectedIndex)
+		' The copy takes values of its own, so changing one leaves the other.
+		cheats(UBound(cheats)).Val_Renamed = cheats(UBound(cheats)).Val_Renamed.Clone()
 		
 		' update lists
 		Call UpdateList(Me.lstAdr, cheats)
@@ -147,9 +150,7 @@ Friend Class frmCheat
 			Next 
 		End If
 		
-		' Keeps at least one slot so UBound still works on the result when nothing matched.
-		If c = 0 Then c = 1
-		' resize the table
+		' resize the table; with no match it keeps no entry (upper bound -1)
 		ReDim Preserve tcheats(c - 1)
 		' update lists
 		Call UpdateList(Me.lsttm, tcheats)
@@ -171,13 +172,15 @@ Friend Class frmCheat
 	
 	Private Sub cmdNew_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNew.Click
 		fs = True
-		' Only the shown list is cleared; cheats keeps its entries.
+		' The cheats go with the shown list, so none is written to RAM any more.
+		Erase cheats
 		lstAdr.Items.Clear()
 	End Sub
 	
 	Private Sub cmdSav_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSav.Click
 		Dim file As String
-		Dim tfile As Integer
+		' With no list UBound fails and -1, an empty list, is stored.
+		Dim tfile As Integer = -1
 		On Error Resume Next
 		file = Dialog.ShowSave(Me.Handle.ToInt32, "Select a name to save the Cheat List", Dialog.FileName, "Cheat Files (*.clf)|*.clf", "")
 		If Len(file) < 1 Then Exit Sub
@@ -214,7 +217,8 @@ Friend Class frmCheat
 	
 	Private Sub lstAdr_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lstAdr.DoubleClick
 		Dim test As Integer
-		' change the value
+		' change the value; Cancel, an empty answer or no chosen cheat changes nothing
+		On Error GoTo 1
 		test = CInt(InputBox("Give a value"))
 		' Size 1 means two bytes, split high byte first like the search.
 		If cheats(lstAdr.SelectedIndex).Size = 1 Then
@@ -225,16 +229,20 @@ Friend Class frmCheat
 		End If
 		' update lists
 		Call UpdateList(Me.lstAdr, cheats)
+1: 
 	End Sub
 	
 	Private Sub lsttm_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lsttm.DoubleClick
-		' copy the value in a new cheats
+		' copy the value in a new cheats; with no selection nothing is copied
+		If lsttm.SelectedIndex < 0 Then Exit Sub
 		On Error GoTo 1
 		' When cheats has never been allocated, UBound fails and the handler below creates a
 		' one-entry list.
 		ReDim Preserve cheats(UBound(cheats) + 1)
 2: 
 		cheats(UBound(cheats)) = tcheats(lsttm.SelectedIndex)
+		' The cheat takes values of its own, apart from the found entry's.
+		cheats(UBound(cheats)).Val_Renamed = cheats(UBound(cheats)).Val_Renamed.Clone()
 		' update lists
 		Call UpdateList(Me.lstAdr, cheats)
 		Exit Sub
@@ -272,17 +280,18 @@ Friend Class frmCheat
 		' reduce the number of cheat by searching for the same value at same address
 		Dim ttcheats() As cheat
 		Dim ncheats() As cheat
-		' Both keep the previous results, because cmdFind_Click allocates a new tcheats with the
-		' fresh matches.
+		' With no previous results there is nothing to narrow.
+		If tcheats Is Nothing Then Exit Sub
+		' ttcheats keeps the previous results, because cmdFind_Click allocates a new tcheats with
+		' the fresh matches; ncheats starts empty and takes those found again.
 		ttcheats = tcheats
-		ncheats = tcheats
+		ReDim ncheats(-1)
 		cmdFind_Click(cmdFind, New System.EventArgs())
 		
 		For i = 0 To UBound(ttcheats)
 			For j = 0 To UBound(tcheats)
-				' Only Address is compared, so an entry is kept if the new search found that
-				' address in any bank.
-				If ttcheats(i).Address = tcheats(j).Address Then
+				' An entry is kept where the new search found its address in its own bank.
+				If ttcheats(i).Address = tcheats(j).Address And ttcheats(i).Bank = tcheats(j).Bank Then
 					ReDim Preserve ncheats(c)
 					ncheats(c) = ttcheats(i)
 					c = c + 1

@@ -118,8 +118,9 @@ Module z80cmd
         tmp_val2 = -CShort(getC())
         tmp_val = (((Accumulator - reg8) - tmp_val2) And 255)
         setZ(CByte(tmp_val = 0))
-        setC(Accumulator < tmp_val)
-        setH(CByte((Accumulator And 15) < (tmp_val And 15)))
+        ' The borrows are read before the wrap: with the carry, 5 - 255 - 1 wraps back to 5.
+        setC(((Accumulator - reg8) - tmp_val2) < 0)
+        setH(CByte((((Accumulator And 15) - (reg8 And 15)) - tmp_val2) < 0))
         setN(255)
         Accumulator = tmp_val
     End Sub
@@ -184,7 +185,8 @@ Module z80cmd
         tmp_val = reg8
         reg8 -= 1
         reg8 = reg8 And 255
-        setH(CByte((reg8 And 15) < (tmp_val And 15)))
+        ' A borrow from bit 4 leaves a larger low nibble, e.g. 10 becomes 0F.
+        setH(CByte((reg8 And 15) > (tmp_val And 15)))
         setZ(CByte(reg8 = 0))
         setN(255)
     End Sub
@@ -230,13 +232,14 @@ Module z80cmd
         End If
         tmp_val = StackPointer + Value
         tmp_val = (tmp_val And 65535)
+        ' Carry and half-carry come out of bits 7 and 3 of the low byte.
         If Value > 0 Then
-            setC(StackPointer > tmp_val)
-            setH(CByte(((StackPointer Xor CInt(Value) Xor tmp_val) And 4096) > 0))
+            setC(((StackPointer Xor CInt(Value) Xor tmp_val) And 256) > 0)
+            setH(CByte(((StackPointer Xor CInt(Value) Xor tmp_val) And 16) > 0))
             StackPointer = tmp_val
         Else
-            setC(StackPointer < tmp_val)
-            setH(CByte(((StackPointer Xor CInt(Value) Xor tmp_val) And 4096) > 0))
+            setC(((StackPointer Xor CInt(Value) Xor tmp_val) And 256) > 0)
+            setH(CByte(((StackPointer Xor CInt(Value) Xor tmp_val) And 16) > 0))
             StackPointer = tmp_val
         End If
         setZ(0)

@@ -38,8 +38,33 @@ Public Class CheatTests
 
     ' A double-click on a found entry.
     Private Shared Sub Choose(ByVal Window As frmCheat, ByVal Entry As String)
-        Window.lsttm.SelectedIndex = Window.lsttm.Items.IndexOf(Entry)
-        GetType(frmCheat).GetMethod("lsttm_DoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Window, {Window.lsttm, EventArgs.Empty})
+        DoubleClick(Window, Window.lsttm, Window.lsttm.Items.IndexOf(Entry))
+    End Sub
+
+    ' A double-click on line Index of List, -1 for none.
+    Private Shared Sub DoubleClick(ByVal Window As frmCheat, ByVal List As ListBox, ByVal Index As Integer)
+        List.SelectedIndex = Index
+        GetType(frmCheat).GetMethod(List.Name & "_DoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Window, {List, EventArgs.Empty})
+    End Sub
+
+    ' Text typed in the prompt that Body opens, then OK; Nothing for Cancel.
+    Private Shared Sub Answer(ByVal Text As String, ByVal Body As Action)
+        Using User As New Windows.Forms.Timer With {.Interval = 20}
+            AddHandler User.Tick, Sub()
+                                      For Each Prompt As Form In Application.OpenForms
+                                          If Prompt.AcceptButton Is Nothing Then Continue For
+                                          If Text Is Nothing Then
+                                              Prompt.DialogResult = DialogResult.Cancel
+                                          Else
+                                              Prompt.Controls.OfType(Of TextBox)().First().Text = Text
+                                              Prompt.DialogResult = DialogResult.OK
+                                          End If
+                                          Exit For
+                                      Next
+                                  End Sub
+            User.Start()
+            Body()
+        End Using
     End Sub
 
     Private Shared Function Lines(ByVal List As ListBox) As String()
@@ -49,6 +74,9 @@ Public Class CheatTests
     <Fact>
     Public Sub FindThenResumeKeepOnlyTheAddressesThatStillHoldTheValue()
         WithWindow(Sub(Window)
+                       ' Resume before any Find has nothing to narrow.
+                       Find(Window, 0, "90", Again:=True)
+                       Assert.Empty(Lines(Window.lsttm))
                        Find(Window, 0, "90")
                        Assert.Superset(New HashSet(Of String)({"49152,0 :90", "49153,0 :90", "49154,0 :90"}), New HashSet(Of String)(Lines(Window.lsttm)))
                        RunOn(30)
@@ -56,6 +84,43 @@ Public Class CheatTests
                        Assert.Contains("49152,0 :90", Lines(Window.lsttm))
                        Assert.DoesNotContain("49153,0 :90", Lines(Window.lsttm))
                        Assert.DoesNotContain("49154,0 :90", Lines(Window.lsttm))
+                       ' A value that none of them holds leaves none.
+                       Find(Window, 0, "91", Again:=True)
+                       Assert.Empty(Lines(Window.lsttm))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WithNoLineChosenADoubleClickAndCopyAddNothing()
+        WithWindow(Sub(Window)
+                       Find(Window, 0, "90")
+                       Choose(Window, "49152,0 :90")
+                       DoubleClick(Window, Window.lsttm, -1)
+                       Window.lstAdr.SelectedIndex = -1
+                       Window.cmdCopy.PerformClick()
+                       Choose(Window, "49153,0 :90")
+                       Assert.Equal({"49152,0 :90", "49153,0 :90"}, Lines(Window.lstAdr))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheValueAndAddressPromptsChangeOnlyTheChosenCheatAndOnlyWhenAnswered()
+        WithWindow(Sub(Window)
+                       Find(Window, 0, "90")
+                       Choose(Window, "49152,0 :90")
+                       Window.lstAdr.SelectedIndex = 0
+                       Window.cmdCopy.PerformClick()
+                       ' The copy takes a value of its own.
+                       Answer("40", Sub() DoubleClick(Window, Window.lstAdr, 1))
+                       Assert.Equal({"49152,0 :90", "49152,0 :40"}, Lines(Window.lstAdr))
+                       ' Cancel keeps the value and the address.
+                       Answer(Nothing, Sub() DoubleClick(Window, Window.lstAdr, 1))
+                       Window.lstAdr.SelectedIndex = 1
+                       Answer(Nothing, AddressOf Window.cmdCo.PerformClick)
+                       Assert.Equal({"49152,0 :90", "49152,0 :40"}, Lines(Window.lstAdr))
+                       Window.lstAdr.SelectedIndex = 1
+                       Answer("49153", AddressOf Window.cmdCo.PerformClick)
+                       Assert.Equal({"49152,0 :90", "49153,0 :40"}, Lines(Window.lstAdr))
                    End Sub)
     End Sub
 
@@ -106,6 +171,12 @@ Public Class CheatTests
                        Window.chkck.CheckState = CheckState.Unchecked
                        RunOn(3)
                        Assert.True(RAM(&HC002)(0) > &H5A)
+                       ' Restart leaves no cheat to hold it.
+                       Window.cmdNew.PerformClick()
+                       Window.chkck.CheckState = CheckState.Checked
+                       Dim Count As Integer = RAM(&HC002)(0)
+                       RunOn(3)
+                       Assert.True(RAM(&HC002)(0) > Count)
                    End Sub)
     End Sub
 

@@ -39,8 +39,12 @@ Public Class JoypadTests
                  Dim Saved As String = GetSetting("GBE", "Joy", "ab", "")
                  Play(Rom(ReadPad), 1)
                  Dim Window As JoyConfigForm = JoyConfigForm.Instance
-                 ' The user's steps while the key window waits: the A slot, the C key, Close.
+                 ' The user's steps while the key window waits: the A slot, the C key, and once it
+                 ' is let go the A slot and the C key again, Close.
                  Dim Script As New Queue(Of Action)
+                 Script.Enqueue(Sub() Window.KeyButtons(4).PerformClick())
+                 Script.Enqueue(Sub() KeyMessage(Keys.C, True))
+                 Script.Enqueue(Sub() KeyMessage(Keys.C, False))
                  Script.Enqueue(Sub() Window.KeyButtons(4).PerformClick())
                  Script.Enqueue(Sub() KeyMessage(Keys.C, True))
                  Script.Enqueue(Sub() Window.Command1.PerformClick())

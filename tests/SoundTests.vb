@@ -6,13 +6,13 @@ Imports Microsoft.DirectX.DirectSound
 ''' </summary>
 Public Class SoundTests
 
-    Private Shared Function Tone(ByVal Length As Byte, ByVal Envelope As Byte, ByVal Control As Byte, Optional ByVal Sweep As Byte = 0) As String
+    Private Shared Function Tone(ByVal Length As Byte, ByVal Envelope As Byte, ByVal Control As Byte, Optional ByVal Sweep As Byte = 0, Optional ByVal Frequency As Byte = &HD6) As String
         Return Rom({
             &H3E, &H80, &HE0, &H26,         ' master switch on
             &H3E, Sweep, &HE0, &H10,
             &H3E, Length, &HE0, &H11,       ' duty and length
             &H3E, Envelope, &HE0, &H12,
-            &H3E, &HD6, &HE0, &H13,         ' frequency 6D6 (1750): 131072 / 298 Hz
+            &H3E, Frequency, &HE0, &H13,    ' frequency 6D6 (1750): 131072 / 298 Hz
             &H3E, Control, &HE0, &H14,      ' start, and the frequency's high bits
             &H18, &HFE})
     End Function
@@ -45,6 +45,11 @@ Public Class SoundTests
                       Assert.False(TestMode)
                       Assert.Equal(New Byte(7) {}, Samples(chanel1, 8))
                       frmmain.Instance.EmulateSoundItem.PerformClick()
+
+                      ' Frequency 7FF, 131072 Hz, is held at the 100000 samples a second that a
+                      ' buffer takes.
+                      Play(Tone(&H80, &HF0, &H87, Frequency:=&HFF))
+                      Assert.Equal(100000, chanel1.Frequency)
                   End Sub)
     End Sub
 
