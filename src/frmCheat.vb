@@ -86,8 +86,6 @@ Friend Class frmCheat
 		If lstAdr.SelectedIndex < 0 Then Exit Sub
 		ReDim Preserve cheats(UBound(cheats) + 1)
 		cheats(UBound(cheats)) = cheats(lstAdr.SelectedIndex)
-		' The copy takes values of its own, so changing one leaves the other.
-		cheats(UBound(cheats)).Val_Renamed = cheats(UBound(cheats)).Val_Renamed.Clone()
 		
 		' update lists
 		Call UpdateList(Me.lstAdr, cheats)
@@ -220,6 +218,8 @@ Friend Class frmCheat
 		' change the value; Cancel, an empty answer or no chosen cheat changes nothing
 		On Error GoTo 1
 		test = CInt(InputBox("Give a value"))
+		' New values, not the ones a copied or found entry shares with this cheat.
+		ReDim cheats(lstAdr.SelectedIndex).Val_Renamed(3)
 		' Size 1 means two bytes, split high byte first like the search.
 		If cheats(lstAdr.SelectedIndex).Size = 1 Then
 			cheats(lstAdr.SelectedIndex).Val_Renamed(0) = test \ 256
@@ -241,8 +241,6 @@ Friend Class frmCheat
 		ReDim Preserve cheats(UBound(cheats) + 1)
 2: 
 		cheats(UBound(cheats)) = tcheats(lsttm.SelectedIndex)
-		' The cheat takes values of its own, apart from the found entry's.
-		cheats(UBound(cheats)).Val_Renamed = cheats(UBound(cheats)).Val_Renamed.Clone()
 		' update lists
 		Call UpdateList(Me.lstAdr, cheats)
 		Exit Sub

@@ -233,15 +233,9 @@ Module z80cmd
         tmp_val = StackPointer + Value
         tmp_val = (tmp_val And 65535)
         ' Carry and half-carry come out of bits 7 and 3 of the low byte.
-        If Value > 0 Then
-            setC(((StackPointer Xor CInt(Value) Xor tmp_val) And 256) > 0)
-            setH(CByte(((StackPointer Xor CInt(Value) Xor tmp_val) And 16) > 0))
-            StackPointer = tmp_val
-        Else
-            setC(((StackPointer Xor CInt(Value) Xor tmp_val) And 256) > 0)
-            setH(CByte(((StackPointer Xor CInt(Value) Xor tmp_val) And 16) > 0))
-            StackPointer = tmp_val
-        End If
+        setC(((StackPointer Xor CInt(Value) Xor tmp_val) And 256) > 0)
+        setH(CByte(((StackPointer Xor CInt(Value) Xor tmp_val) And 16) > 0))
+        StackPointer = tmp_val
         setZ(0)
         setN(0)
     End Sub
