@@ -551,7 +551,7 @@ Friend Module Declares
 
     Public Declare Function VarPtr Lib "msvbvm50" (ByRef var As Object) As Int32
 
-    Public Structure CartIinfo
+    Public Structure CartInfo
         <VBFixedArray(47)> Dim NGraph() As Byte
         Dim Title As String
         <VBFixedArray(15)> Dim titleB() As Byte

@@ -12,7 +12,7 @@ Module DirectXHost
 
     Public DSound As Microsoft.DirectX.DirectSound.Device
     Public desc As BufferDescription, descFormat As Microsoft.DirectX.DirectSound.WaveFormat
-    Public chanel1 As SecondaryBuffer, chanel2 As SecondaryBuffer, chanel3 As SecondaryBuffer
+    Public channel1 As SecondaryBuffer, channel2 As SecondaryBuffer, channel3 As SecondaryBuffer
 
     ''' <summary>
     ''' Siz scales the 160 by 144 screen; for example, Siz 3 gives a 480 by 432 picture box. Builds
@@ -21,7 +21,7 @@ Module DirectXHost
     Public Sub initGxMode1(ByRef Siz As Int32, Optional ByRef FULLSCREEN As Boolean = False)
         Dim desc As New SurfaceDescription, caps As New SurfaceCaps
 
-        initPart2(frmmain.Instance.Picture1, Siz)
+        initDestination(frmmain.Instance.Picture1, Siz)
         frmmain.Instance.Picture1.BorderStyle = BorderStyle.None
         frmmain.Instance.Picture1.BackColor = ColorTranslator.FromOle(RGB(256, 256, 256))
         frmmain.Instance.Picture1.Width = 160 * Siz
@@ -68,7 +68,7 @@ Module DirectXHost
         ' 160 × 144 pixels × 2 bytes = 46080.
         BitmapInfoData.Header.biSizeImage = 46080
     End Sub
-    Public Sub initPart2(ByRef dest As PictureBox, ByRef Siz As Int32)
+    Public Sub initDestination(ByRef dest As PictureBox, ByRef Siz As Int32)
         dest.BorderStyle = BorderStyle.None
         dest.BackColor = ColorTranslator.FromOle(RGB(256, 256, 256))
         dest.Width = 160 * Siz
@@ -133,14 +133,14 @@ Module DirectXHost
         desc.StickyFocus = True
         desc.LocateInHardware = True
 
-        ' chanel1 and chanel2 are created with 8 bytes. BufferBytes changes only after both exist,
-        ' so chanel3 alone gets 32.
+        ' channel1 and channel2 are created with 8 bytes. BufferBytes changes only after both exist,
+        ' so channel3 alone gets 32.
         desc.BufferBytes = 8
-        chanel1 = New SecondaryBuffer(desc, DSound) : chanel1.Volume = -1
-        chanel2 = New SecondaryBuffer(desc, DSound) : chanel2.Volume = -1
+        channel1 = New SecondaryBuffer(desc, DSound) : channel1.Volume = -1
+        channel2 = New SecondaryBuffer(desc, DSound) : channel2.Volume = -1
 
         desc.BufferBytes = 32
-        chanel3 = New SecondaryBuffer(desc, DSound) : chanel3.Volume = -1
+        channel3 = New SecondaryBuffer(desc, DSound) : channel3.Volume = -1
     End Sub
     ''' <summary>
     ''' An 8-byte looping buffer played at freq*8 samples per second repeats freq times a second.
@@ -148,14 +148,14 @@ Module DirectXHost
     ''' 100000, the most that a buffer takes.
     ''' </summary>
     Public Sub writeBuffer1(ByRef data() As Byte, ByVal freq As Double)
-        chanel1.Frequency = Math.Min(freq * 8, 100000)
-        chanel1.Write(0, data, LockFlag.None)
-        If Not chanel1.Status.Playing Then chanel1.Play(0, BufferPlayFlags.Looping)
+        channel1.Frequency = Math.Min(freq * 8, 100000)
+        channel1.Write(0, data, LockFlag.None)
+        If Not channel1.Status.Playing Then channel1.Play(0, BufferPlayFlags.Looping)
     End Sub
     Public Sub writeBuffer2(ByRef data() As Byte, ByVal freq As Double)
-        chanel2.Frequency = Math.Min(freq * 8, 100000)
-        chanel2.Write(0, data, LockFlag.None)
-        If Not chanel2.Status.Playing Then chanel2.Play(0, BufferPlayFlags.Looping)
+        channel2.Frequency = Math.Min(freq * 8, 100000)
+        channel2.Write(0, data, LockFlag.None)
+        If Not channel2.Status.Playing Then channel2.Play(0, BufferPlayFlags.Looping)
     End Sub
     Public Sub writeBuffer3(ByRef data() As Byte, ByVal freq As Int32)
         ' 32 samples per loop, so the playback rate is freq*32, held between 100 and 100000. For
@@ -163,9 +163,9 @@ Module DirectXHost
         freq *= 32
         If freq < 100 Then freq = 100
         If freq > 100000 Then freq = 100000
-        chanel3.Frequency = freq
-        chanel3.Write(0, data, LockFlag.None)
-        If Not chanel3.Status.Playing Then chanel3.Play(0, BufferPlayFlags.Looping)
+        channel3.Frequency = freq
+        channel3.Write(0, data, LockFlag.None)
+        If Not channel3.Status.Playing Then channel3.Play(0, BufferPlayFlags.Looping)
     End Sub
     ''' <summary>
     ''' Zero-filled buffers sized to match the 8-byte and 32-byte channels.

@@ -81,10 +81,10 @@ Module Graphics
             ' bytes.
             If RAM(65344)(0) And 8 Then
                 tilemap = &H9C00
-                TimeStamp = &H9C00
+                BackgroundMap = &H9C00
             Else
                 tilemap = &H9800
-                TimeStamp = &H9800
+                BackgroundMap = &H9800
             End If
             tileend = tilemap + 1023
             ' The tile under the left edge is (scroll x) \ 8, and the row inside a tile is (scroll
@@ -386,10 +386,10 @@ Module Graphics
         If BackgroundVisible Then
             If RAM(65344)(0) And 8 Then
                 tilemap = &H9C00
-                TimeStamp = &H9C00
+                BackgroundMap = &H9C00
             Else
                 tilemap = &H9800
-                TimeStamp = &H9800
+                BackgroundMap = &H9800
             End If
             tileend = tilemap + 1023
             xoffset = RAM(65347)(0)
@@ -840,7 +840,7 @@ Module Graphics
     ''' Saves vram as a bitmap next to the executable. The name comes from the ROM title and the
     ''' first counter t, counting from 0, whose file is missing or empty.
     ''' </summary>
-    Sub SrceenShot()
+    Sub ScreenShot()
         Dim fn As String
         Dim t As Integer
         Dim shot(159, 143) As Short

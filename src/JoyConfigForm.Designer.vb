@@ -14,7 +14,7 @@ Partial Class JoyConfigForm
     Public ToolTip1 As System.Windows.Forms.ToolTip
     Public WithEvents FastDisableKeyButton As System.Windows.Forms.Button
     Public WithEvents FastEnableKeyButton As System.Windows.Forms.Button
-    Public WithEvents Command1 As System.Windows.Forms.Button
+    Public WithEvents CloseButton As System.Windows.Forms.Button
     Public WithEvents SelectKeyButton As System.Windows.Forms.Button
     Public WithEvents StartKeyButton As System.Windows.Forms.Button
     Public WithEvents BKeyButton As System.Windows.Forms.Button
@@ -43,7 +43,7 @@ Partial Class JoyConfigForm
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(components)
         Me.FastDisableKeyButton = New System.Windows.Forms.Button
         Me.FastEnableKeyButton = New System.Windows.Forms.Button
-        Me.Command1 = New System.Windows.Forms.Button
+        Me.CloseButton = New System.Windows.Forms.Button
         Me.SelectKeyButton = New System.Windows.Forms.Button
         Me.StartKeyButton = New System.Windows.Forms.Button
         Me.BKeyButton = New System.Windows.Forms.Button
@@ -96,18 +96,18 @@ Partial Class JoyConfigForm
         Me.FastEnableKeyButton.TabIndex = 17
         Me.FastEnableKeyButton.Text = "Command1"
         '
-        'Command1
+        'CloseButton
         '
-        Me.Command1.BackColor = System.Drawing.SystemColors.Control
-        Me.Command1.Cursor = System.Windows.Forms.Cursors.Default
-        Me.Command1.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Command1.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.Command1.Location = New System.Drawing.Point(8, 240)
-        Me.Command1.Name = "Command1"
-        Me.Command1.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Command1.Size = New System.Drawing.Size(137, 25)
-        Me.Command1.TabIndex = 16
-        Me.Command1.Text = "Close"
+        Me.CloseButton.BackColor = System.Drawing.SystemColors.Control
+        Me.CloseButton.Cursor = System.Windows.Forms.Cursors.Default
+        Me.CloseButton.Font = New System.Drawing.Font("Arial", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CloseButton.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.CloseButton.Location = New System.Drawing.Point(8, 240)
+        Me.CloseButton.Name = "CloseButton"
+        Me.CloseButton.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.CloseButton.Size = New System.Drawing.Size(137, 25)
+        Me.CloseButton.TabIndex = 16
+        Me.CloseButton.Text = "Close"
         '
         'SelectKeyButton
         '
@@ -368,7 +368,7 @@ Partial Class JoyConfigForm
         Me.ClientSize = New System.Drawing.Size(152, 267)
         Me.Controls.Add(Me.FastDisableKeyButton)
         Me.Controls.Add(Me.FastEnableKeyButton)
-        Me.Controls.Add(Me.Command1)
+        Me.Controls.Add(Me.CloseButton)
         Me.Controls.Add(Me.SelectKeyButton)
         Me.Controls.Add(Me.StartKeyButton)
         Me.Controls.Add(Me.BKeyButton)

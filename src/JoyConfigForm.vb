@@ -5,13 +5,13 @@ Public Class JoyConfigForm
         MyBase.New()
         ' The first instance becomes the shared one when it is built through Instance or when this
         ' form is the entry point's type.
-        If frmmain_ Is Nothing Then
-            If frmmaininit_ Then
-                frmmain_ = Me
+        If JoyConfigForm_ Is Nothing Then
+            If JoyConfigForminit_ Then
+                JoyConfigForm_ = Me
             Else
                 Try
                     If System.Reflection.Assembly.GetExecutingAssembly.EntryPoint.DeclaringType Is Me.GetType Then
-                        frmmain_ = Me
+                        JoyConfigForm_ = Me
                     End If
                 Catch
                 End Try
@@ -20,22 +20,22 @@ Public Class JoyConfigForm
         'This call is required by the Windows Form Designer.
         InitializeComponent()
     End Sub
-    Private Shared frmmain_ As JoyConfigForm
+    Private Shared JoyConfigForm_ As JoyConfigForm
     Public Shared Property Instance() As JoyConfigForm
         Get
             ' A disposed instance is replaced, so a closed window can be opened again.
-            If (frmmain_ Is Nothing OrElse frmmain_.IsDisposed) Then
-                frmmaininit_ = True
-                frmmain_ = New JoyConfigForm
-                frmmaininit_ = False
+            If (JoyConfigForm_ Is Nothing OrElse JoyConfigForm_.IsDisposed) Then
+                JoyConfigForminit_ = True
+                JoyConfigForm_ = New JoyConfigForm
+                JoyConfigForminit_ = False
             End If
-            Return frmmain_
+            Return JoyConfigForm_
         End Get
         Set(ByVal Value As JoyConfigForm)
-            frmmain_ = Value
+            JoyConfigForm_ = Value
         End Set
     End Property
-    Private Shared frmmaininit_ As Boolean
+    Private Shared JoyConfigForminit_ As Boolean
 #End Region
     Dim done, wk As Integer
     Public Sub confkeys()
@@ -114,20 +114,20 @@ Public Class JoyConfigForm
             wk = -1
         End If
     End Sub
-    Private Sub cmdj_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles KeyButtons.Click
+    Private Sub KeyButtons_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles KeyButtons.Click
         ' Indexes 0 to 9 come from SetIndex in the designer and must match the Select Case
         ' branches and the order used in confkeys.
         Dim Index As Short = KeyButtons.GetIndex(eventSender)
         wk = Index
         KeyButtons(Index).Text = "..."
     End Sub
-    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CloseButton.Click
         done = 1
     End Sub
-    Private Sub frmJoy_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Closed
+    Private Sub JoyConfigForm_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Closed
         done = 1
     End Sub
-    Private Sub frmJoy_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub JoyConfigForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     End Sub
     Public Sub CheckKeys2()
         Try

@@ -10,7 +10,7 @@ Module Sound
     Private Steps As Integer
     ' Which of the eight steps of a square wave are high, for the duties 12.5, 25, 50 and 75%.
     Private ReadOnly Duties() As Integer = {&H1, &H81, &H87, &H7E}
-    ' chanel1 and chanel2 hold eight samples.
+    ' channel1 and channel2 hold eight samples.
     Private Square1(7) As Byte, Square2(7) As Byte
 
     ''' <summary>

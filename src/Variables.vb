@@ -79,7 +79,7 @@ Public xoffset As Integer, yoffset As Integer
 Public tileend As Integer, HByte As Integer, LByte As Integer, SpriteY As Integer, DeltaX As Integer, DeltaY As Integer
 Public spat As Integer
 Public lolm As Integer, RenderX As Integer, memptr As Integer
-Public TempA As Integer, TempB As Integer, TempC As Integer, RenderY As Integer, TimeStamp As Integer
+Public TempA As Integer, TempB As Integer, TempC As Integer, RenderY As Integer, BackgroundMap As Integer
 Public BitmapInfoData As BITMAPINFO
 Public destH As Integer, destW As Integer, desthimg As Integer, desthdc As IntPtr
 ''' <summary>
@@ -115,7 +115,7 @@ Public TileClasses(0 To 19) As Short
 Public curStart As Double, curFreq As Double, CurEnd As Double
 Public dblResult As Double
 Public SkipFrame As Boolean
-Public rominfo As CartIinfo
+Public rominfo As CartInfo
 ' New Vars
 Public CartTitles(255) As String, RomNames(255) As String, RamNames(255) As String, Rosn(255) As Integer, Rasn(255) As Integer
 ''' <summary>
@@ -146,7 +146,7 @@ Public Channel3Clocks(0 To 3) As Integer, Channel3Envelope(0 To 3) As Byte
 Public Channel4Clocks(0 To 3) As Integer, Channel4Envelope(0 To 3) As Byte
 Public ClCleft As Integer
 ''' <summary>
-''' 32 bytes each. Of the DirectSound buffers, only chanel3 is 32 bytes; chanel1 and chanel2 hold 8.
+''' 32 bytes each. Of the DirectSound buffers, only channel3 is 32 bytes; channel1 and channel2 hold 8.
 ''' </summary>
 Public AudioBuffer1(0 To 31) As Byte, AudioBuffer2(0 To 31) As Byte, AudioBuffer3(0 To 31) As Byte, AudioBuffer4(0 To 31) As Byte
 Public PadUp As Integer, PadDown As Integer, PadLeft As Integer, PadRight As Integer, ButtonA As Integer, ButtonB As Integer

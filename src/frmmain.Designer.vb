@@ -16,7 +16,7 @@ Partial Class frmmain
 
     Public WithEvents MainMenu1 As System.Windows.Forms.MainMenu
     Public WithEvents FileMenu As System.Windows.Forms.MenuItem
-    Public WithEvents starte As System.Windows.Forms.MenuItem
+    Public WithEvents OpenRomItem As System.Windows.Forms.MenuItem
     Public WithEvents ExitMenuItem As System.Windows.Forms.MenuItem
     Public WithEvents EmulatorMenu As System.Windows.Forms.MenuItem
     Public WithEvents EmulateGbcItem As System.Windows.Forms.MenuItem
@@ -70,7 +70,7 @@ Partial Class frmmain
         Me.components = New System.ComponentModel.Container
         Me.MainMenu1 = New System.Windows.Forms.MainMenu
         Me.FileMenu = New System.Windows.Forms.MenuItem
-        Me.starte = New System.Windows.Forms.MenuItem
+        Me.OpenRomItem = New System.Windows.Forms.MenuItem
         Me.ExitMenuItem = New System.Windows.Forms.MenuItem
         Me.EmulatorMenu = New System.Windows.Forms.MenuItem
         Me.EmulateGbcItem = New System.Windows.Forms.MenuItem
@@ -126,13 +126,13 @@ Partial Class frmmain
         'FileMenu
         '
         Me.FileMenu.Index = 0
-        Me.FileMenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.starte, Me.ExitMenuItem})
+        Me.FileMenu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.OpenRomItem, Me.ExitMenuItem})
         Me.FileMenu.Text = "File"
         '
-        'starte
+        'OpenRomItem
         '
-        Me.starte.Index = 0
-        Me.starte.Text = "Open rom"
+        Me.OpenRomItem.Index = 0
+        Me.OpenRomItem.Text = "Open rom"
         '
         'ExitMenuItem
         '

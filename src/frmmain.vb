@@ -13,7 +13,7 @@ Public Class frmmain
     ' The picture is ScreenSize times the Game Boy's 160 by 144 (Video > Resolution).
     Private ScreenSize As Integer
 
-    Private Sub starte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles starte.Click
+    Private Sub starte_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenRomItem.Click
         OpenFile.Filter = "Game Boy roms (*.gb;*.gbc)|*.gb;*.gbc"
         If OpenFile.ShowDialog(Me) = DialogResult.OK Then OpenRom(OpenFile.FileName)
     End Sub

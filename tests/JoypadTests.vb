@@ -47,7 +47,7 @@ Public Class JoypadTests
                  Script.Enqueue(Sub() KeyMessage(Keys.C, False))
                  Script.Enqueue(Sub() Window.KeyButtons(4).PerformClick())
                  Script.Enqueue(Sub() KeyMessage(Keys.C, True))
-                 Script.Enqueue(Sub() Window.Command1.PerformClick())
+                 Script.Enqueue(Sub() Window.CloseButton.PerformClick())
                  Try
                      Using User As New Windows.Forms.Timer With {.Interval = 20}
                          AddHandler User.Tick, Sub() If Script.Count > 0 Then Script.Dequeue()()

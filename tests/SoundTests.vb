@@ -36,20 +36,20 @@ Public Class SoundTests
     Public Sub ARomThatPlaysAToneSetsChannelOnesFrequencyAndWave()
         WithSound(Sub()
                       Play(Tone(&H80, &HF0, &H86))
-                      Assert.Equal(CInt(131072 / 298 * 8), chanel1.Frequency)
-                      Assert.True(chanel1.Status.Playing)
+                      Assert.Equal(CInt(131072 / 298 * 8), channel1.Frequency)
+                      Assert.True(channel1.Status.Playing)
                       ' Duty 50%, volume 15: 128 plus or minus 120.
-                      Assert.Equal(New Byte() {248, 248, 248, 8, 8, 8, 8, 248}, Samples(chanel1, 8))
+                      Assert.Equal(New Byte() {248, 248, 248, 8, 8, 8, 8, 248}, Samples(channel1, 8))
                       ' Emulate Sound off silences it.
                       frmmain.Instance.EmulateSoundItem.PerformClick()
                       Assert.False(TestMode)
-                      Assert.Equal(New Byte(7) {}, Samples(chanel1, 8))
+                      Assert.Equal(New Byte(7) {}, Samples(channel1, 8))
                       frmmain.Instance.EmulateSoundItem.PerformClick()
 
                       ' Frequency 7FF, 131072 Hz, is held at the 100000 samples a second that a
                       ' buffer takes.
                       Play(Tone(&H80, &HF0, &H87, Frequency:=&HFF))
-                      Assert.Equal(100000, chanel1.Frequency)
+                      Assert.Equal(100000, channel1.Frequency)
                   End Sub)
     End Sub
 
@@ -65,8 +65,8 @@ Public Class SoundTests
             &H18, &HFE}
         WithSound(Sub()
                       Play(Rom(Code))
-                      Assert.Equal(256 * 32, chanel3.Frequency)
-                      Dim Wave() As Byte = Samples(chanel3, 32)
+                      Assert.Equal(256 * 32, channel3.Frequency)
+                      Dim Wave() As Byte = Samples(channel3, 32)
                       For i As Integer = 0 To 31 Step 2
                           Assert.Equal(0, Wave(i))
                           Assert.Equal(240, Wave(i + 1))
@@ -79,13 +79,13 @@ Public Class SoundTests
         WithSound(Sub()
                       ' Length 63 of 64 runs out at the first step.
                       Play(Tone(&HBF, &HF0, &HC6))
-                      Assert.Equal(New Byte(7) {}, Samples(chanel1, 8))
+                      Assert.Equal(New Byte(7) {}, Samples(channel1, 8))
 
                       Play(Tone(&H80, &HF0, &H86))
-                      Assert.NotEqual(New Byte(7) {}, Samples(chanel1, 8))
+                      Assert.NotEqual(New Byte(7) {}, Samples(channel1, 8))
                       WriteM(&HFF26, 0)
                       RunOn(2)
-                      Assert.Equal(New Byte(7) {}, Samples(chanel1, 8))
+                      Assert.Equal(New Byte(7) {}, Samples(channel1, 8))
                   End Sub)
     End Sub
 
@@ -94,12 +94,12 @@ Public Class SoundTests
         WithSound(Sub()
                       ' Volume 15 down one step each 7 64ths of a second.
                       Play(Tone(&H80, &HF7, &H86), 12)
-                      Dim High As Byte = Samples(chanel1, 1)(0)
+                      Dim High As Byte = Samples(channel1, 1)(0)
                       Assert.InRange(High, 129, 247)
 
                       ' Each 128th of a second the frequency grows by half until past 2047.
                       Play(Tone(&H80, &HF0, &H86, &H11), 6)
-                      Assert.Equal(New Byte(7) {}, Samples(chanel1, 8))
+                      Assert.Equal(New Byte(7) {}, Samples(channel1, 8))
                   End Sub)
     End Sub
 End Class
