@@ -66,7 +66,6 @@ Module Z80Cpu
     ''' only the line and column counters, so this must run first for a fresh start.
     ''' </summary>
     Sub reset_z80()
-        Dim tv As Integer
         ' curFreq becomes counter ticks per millisecond. For example, a 10,000,000 Hz counter
         ' gives 10,000.
         QueryPerformanceFrequency(curFreq)
@@ -101,72 +100,40 @@ Module Z80Cpu
         ' With cpuS 0, each line takes 456 clocks; with 1, every line step doubles to 912.
         cpuS = 0
 
-        ' The ports are written through WriteM, the same path the store instructions use. tv
-        ' carries each address in turn.
-        tv = &HFF05
-        WriteM(tv, &H0)
-        tv = &HFF06
-        WriteM(tv, &H0)
-        tv = &HFF07
-        WriteM(tv, &H0)
-        tv = &HFF10
-        WriteM(tv, &H80)
-        tv = &HFF11
-        WriteM(tv, &HBF)
-        tv = &HFF12
-        WriteM(tv, &HF3)
-        tv = &HFF14
-        WriteM(tv, &HBF)
-        tv = &HFF16
-        WriteM(tv, &H3F)
-        tv = &HFF17
-        WriteM(tv, &H0)
-        tv = &HFF19
-        WriteM(tv, &HBF)
-        tv = &HFF1A
-        WriteM(tv, &H7F)
-        tv = &HFF1B
-        WriteM(tv, &HFF)
-        tv = &HFF1C
-        WriteM(tv, &H9F)
-        tv = &HFF1E
-        WriteM(tv, &HBF)
-        tv = &HFF20
-        WriteM(tv, &HFF)
-        tv = &HFF21
-        WriteM(tv, &H0)
-        tv = &HFF22
-        WriteM(tv, &H0)
-        tv = &HFF23
-        WriteM(tv, &HBF)
-        tv = &HFF24
-        WriteM(tv, &H77)
-        tv = &HFF25
-        WriteM(tv, &HF3)
-        tv = &HFF26
-        WriteM(tv, &HF1)
-        tv = &HFF40
-        WriteM(tv, &H91)
-        tv = &HFF42
-        WriteM(tv, &H0)
-        tv = &HFF43
-        WriteM(tv, &H0)
-        tv = &HFF45
-        WriteM(tv, &H0)
-        tv = &HFF47
-        WriteM(tv, &HE4)
-        tv = &HFF48
-        WriteM(tv, &HE4)
-        tv = &HFF49
-        WriteM(tv, &HE4)
-        tv = &HFF4A
-        WriteM(tv, &H0)
-        tv = &HFF4B
-        WriteM(tv, &H0)
+        ' The ports are written through WriteM, the same path the store instructions use.
+        WriteM(&HFF05, &H0)
+        WriteM(&HFF06, &H0)
+        WriteM(&HFF07, &H0)
+        WriteM(&HFF10, &H80)
+        WriteM(&HFF11, &HBF)
+        WriteM(&HFF12, &HF3)
+        WriteM(&HFF14, &HBF)
+        WriteM(&HFF16, &H3F)
+        WriteM(&HFF17, &H0)
+        WriteM(&HFF19, &HBF)
+        WriteM(&HFF1A, &H7F)
+        WriteM(&HFF1B, &HFF)
+        WriteM(&HFF1C, &H9F)
+        WriteM(&HFF1E, &HBF)
+        WriteM(&HFF20, &HFF)
+        WriteM(&HFF21, &H0)
+        WriteM(&HFF22, &H0)
+        WriteM(&HFF23, &HBF)
+        WriteM(&HFF24, &H77)
+        WriteM(&HFF25, &HF3)
+        WriteM(&HFF26, &HF1)
+        WriteM(&HFF40, &H91)
+        WriteM(&HFF42, &H0)
+        WriteM(&HFF43, &H0)
+        WriteM(&HFF45, &H0)
+        WriteM(&HFF47, &HE4)
+        WriteM(&HFF48, &HE4)
+        WriteM(&HFF49, &HE4)
+        WriteM(&HFF4A, &H0)
+        WriteM(&HFF4B, &H0)
         ' &HFFFF is the enable mask IntReq ANDs with &HFF0F. Writing 0 here means no interrupt can
         ' be taken until the program enables one, even though InterruptMasterEnable is True.
-        tv = &HFFFF
-        WriteM(tv, &H0)
+        WriteM(&HFFFF, &H0)
     End Sub
 
     Sub saveS(ByRef filenum As String)
@@ -382,8 +349,8 @@ Module Z80Cpu
                 ColumnMode0 = ClockCycles - 204 - (204 * cpuS)
                 ColumnMode3 = ClockCycles - 376 - (376 * cpuS)
 
-                ' Input is polled once per frame. At most one window message is removed (flag 1)
-                ' and dispatched per frame; within this loop, messages are handled only here.
+                ' Input is polled once per frame. At most one window message is removed and
+                ' dispatched per frame; within this loop, messages are handled only here.
                 CheckKeys()
                 If PeekMessage(message, 0, 0, 0, 1) <> 0 Then
                     TranslateMessage(message)
@@ -739,7 +706,6 @@ Module Z80Cpu
     ''' end.
     ''' </summary>
     Sub RunCycles1()
-        Dim tv As Integer
 
         memval = pb()
         ' This charge depends only on the opcode, not on whether a conditional jump, call or
@@ -786,8 +752,7 @@ Module Z80Cpu
 
             Case &H2 'LD (BC),A
                 ' B is the high byte of the address: B &HC0 and C &H12 give &HC012.
-                tv = (RegB * 256) + RegC
-                WriteM(tv, Accumulator)
+                WriteM((RegB * 256) + RegC, Accumulator)
 
             Case &H3 'INC BC
                 Increment16(RegB, RegC)
@@ -814,8 +779,7 @@ Module Z80Cpu
                 addHL(RegB, RegC)
 
             Case &HA 'LD A,(BC)
-                tv = (RegB * 256) + RegC
-                Accumulator = readM(tv)
+                Accumulator = readM((RegB * 256) + RegC)
 
             Case &HB 'DEC BC
                 Decrement16(RegB, RegC)
@@ -851,8 +815,7 @@ Module Z80Cpu
                 RegD = pb()
 
             Case &H12 'LD (DE),A
-                tv = (RegD * 256) + RegE
-                WriteM(tv, Accumulator)
+                WriteM((RegD * 256) + RegE, Accumulator)
 
             Case &H13 'INC DE
                 Increment16(RegD, RegE)
@@ -876,8 +839,7 @@ Module Z80Cpu
                 addHL(RegD, RegE)
 
             Case &H1A 'LD A,(DE)
-                tv = (RegD * 256) + RegE
-                Accumulator = readM(tv)
+                Accumulator = readM((RegD * 256) + RegE)
 
             Case &H1B 'DEC DE
                 Decrement16(RegD, RegE)
@@ -904,8 +866,7 @@ Module Z80Cpu
                 RegH = pb()
 
             Case &H22 'LD (HL+),A
-                tv = (RegH * 256) + RegL
-                WriteM(tv, Accumulator)
+                WriteM((RegH * 256) + RegL, Accumulator)
                 ' The address is used before HL is incremented. The (HL-) forms likewise use it
                 ' before decrementing.
                 Increment16(RegH, RegL)
@@ -932,8 +893,7 @@ Module Z80Cpu
                 addHL(RegH, RegL)
 
             Case &H2A 'LD A,(HL+)
-                tv = (RegH * 256) + RegL
-                Accumulator = readM(tv)
+                Accumulator = readM((RegH * 256) + RegL)
                 Increment16(RegH, RegL)
 
             Case &H2B 'DEC HL
@@ -958,8 +918,7 @@ Module Z80Cpu
                 StackPointer = pw()
 
             Case &H32 'LD (HL-),A
-                tv = (RegH * 256) + RegL
-                WriteM(tv, Accumulator)
+                WriteM((RegH * 256) + RegL, Accumulator)
                 Decrement16(RegH, RegL)
 
             Case &H33 'INC SP
@@ -967,22 +926,17 @@ Module Z80Cpu
                 StackPointer = (StackPointer + 1) And &HFFFF
 
             Case &H34 'INC (HL)
-                tv = (RegH * 256) + RegL
-                memptr = readM(tv)
+                memptr = readM((RegH * 256) + RegL)
                 Increment(memptr)
-                tv = (RegH * 256) + RegL
-                WriteM(tv, memptr)
+                WriteM((RegH * 256) + RegL, memptr)
 
             Case &H35 'DEC (HL)
-                tv = (RegH * 256) + RegL
-                memptr = readM(tv)
+                memptr = readM((RegH * 256) + RegL)
                 Decrement(memptr)
-                tv = (RegH * 256) + RegL
-                WriteM(tv, memptr)
+                WriteM((RegH * 256) + RegL, memptr)
 
             Case &H36 'LD (HL),n
-                tv = (RegH * 256) + RegL
-                WriteM(tv, pb())
+                WriteM((RegH * 256) + RegL, pb())
 
             Case &H37 'SCF
                 setC((True))
@@ -998,8 +952,7 @@ Module Z80Cpu
                 addHL((StackPointer \ 256), (StackPointer And &HFF))
 
             Case &H3A 'LD A,(HL-)
-                tv = (RegH * 256) + RegL
-                Accumulator = readM(tv)
+                Accumulator = readM((RegH * 256) + RegL)
                 Decrement16(RegH, RegL)
 
             Case &H3B 'DEC SP
@@ -1040,8 +993,7 @@ Module Z80Cpu
                 RegB = RegL
 
             Case &H46 'LD B,(HL)
-                tv = (RegH * 256) + RegL
-                RegB = readM(tv)
+                RegB = readM((RegH * 256) + RegL)
 
             Case &H47 'LD B,a
                 RegB = Accumulator
@@ -1064,8 +1016,7 @@ Module Z80Cpu
                 RegC = RegL
 
             Case &H4E 'LD C,(HL)
-                tv = (RegH * 256) + RegL
-                RegC = readM(tv)
+                RegC = readM((RegH * 256) + RegL)
 
             Case &H4F 'LD C,a
                 RegC = Accumulator
@@ -1088,8 +1039,7 @@ Module Z80Cpu
                 RegD = RegL
 
             Case &H56 'LD D,(HL)
-                tv = (RegH * 256) + RegL
-                RegD = readM(tv)
+                RegD = readM((RegH * 256) + RegL)
 
             Case &H57 'LD D,a
                 RegD = Accumulator
@@ -1112,8 +1062,7 @@ Module Z80Cpu
                 RegE = RegL
 
             Case &H5E 'LD E,(HL)
-                tv = (RegH * 256) + RegL
-                RegE = readM(tv)
+                RegE = readM((RegH * 256) + RegL)
 
             Case &H5F 'LD E,a
                 RegE = Accumulator
@@ -1136,8 +1085,7 @@ Module Z80Cpu
                 RegH = RegL
 
             Case &H66 'LD H,(HL)
-                tv = (RegH * 256) + RegL
-                RegH = readM(tv)
+                RegH = readM((RegH * 256) + RegL)
 
             Case &H67 'LD H,a
                 RegH = Accumulator
@@ -1160,42 +1108,34 @@ Module Z80Cpu
             Case &H6D 'LD L,l
 
             Case &H6E 'LD L,(HL)
-                tv = (RegH * 256) + RegL
-                RegL = readM(tv)
+                RegL = readM((RegH * 256) + RegL)
 
             Case &H6F 'LD L,a
                 RegL = Accumulator
 
             Case &H70 'LD (HL),b
-                tv = (RegH * 256) + RegL
-                WriteM(tv, RegB)
+                WriteM((RegH * 256) + RegL, RegB)
 
             Case &H71 'LD (HL),c
-                tv = (RegH * 256) + RegL
-                WriteM(tv, RegC)
+                WriteM((RegH * 256) + RegL, RegC)
 
             Case &H72 'LD (HL),d
-                tv = (RegH * 256) + RegL
-                WriteM(tv, RegD)
+                WriteM((RegH * 256) + RegL, RegD)
 
             Case &H73 'LD (HL),e
-                tv = (RegH * 256) + RegL
-                WriteM(tv, RegE)
+                WriteM((RegH * 256) + RegL, RegE)
 
             Case &H74 'LD (HL),h
-                tv = (RegH * 256) + RegL
-                WriteM(tv, RegH)
+                WriteM((RegH * 256) + RegL, RegH)
 
             Case &H75 'LD (HL),l
-                tv = (RegH * 256) + RegL
-                WriteM(tv, RegL)
+                WriteM((RegH * 256) + RegL, RegL)
 
             Case &H76 'HALT
                 Halt()
 
             Case &H77 'LD (HL),a
-                tv = (RegH * 256) + RegL
-                WriteM(tv, Accumulator)
+                WriteM((RegH * 256) + RegL, Accumulator)
 
             Case &H78 'LD A,b
                 Accumulator = RegB
@@ -1216,8 +1156,7 @@ Module Z80Cpu
                 Accumulator = RegL
 
             Case &H7E 'LD A,(HL)
-                tv = (RegH * 256) + RegL
-                Accumulator = readM(tv)
+                Accumulator = readM((RegH * 256) + RegL)
 
             Case &H7F 'LD A,a
 
@@ -1240,8 +1179,7 @@ Module Z80Cpu
                 Add(RegL)
 
             Case &H86 'ADD A,(HL)
-                tv = (RegH * 256) + RegL
-                Add(readM(tv))
+                Add(readM((RegH * 256) + RegL))
 
             Case &H87 'ADD A,a
                 Add(Accumulator)
@@ -1265,8 +1203,7 @@ Module Z80Cpu
                 AddWithCarry(RegL)
 
             Case &H8E 'ADC A,(HL)
-                tv = (RegH * 256) + RegL
-                AddWithCarry(readM(tv))
+                AddWithCarry(readM((RegH * 256) + RegL))
 
             Case &H8F 'ADC A
                 AddWithCarry(Accumulator)
@@ -1290,8 +1227,7 @@ Module Z80Cpu
                 Subtract(RegL)
 
             Case &H96 'SUB (HL)
-                tv = (RegH * 256) + RegL
-                Subtract(readM(tv))
+                Subtract(readM((RegH * 256) + RegL))
 
             Case &H97 'SUB A
                 Subtract(Accumulator)
@@ -1315,8 +1251,7 @@ Module Z80Cpu
                 SubtractWithCarry(RegL)
 
             Case &H9E 'SBC A,(HL)
-                tv = (RegH * 256) + RegL
-                SubtractWithCarry(readM(tv))
+                SubtractWithCarry(readM((RegH * 256) + RegL))
 
             Case &H9F 'SBC A
                 SubtractWithCarry(Accumulator)
@@ -1340,8 +1275,7 @@ Module Z80Cpu
                 [And](RegL)
 
             Case &HA6 'AND (HL)
-                tv = (RegH * 256) + RegL
-                [And](readM(tv))
+                [And](readM((RegH * 256) + RegL))
 
             Case &HA7 'AND A
                 [And](Accumulator)
@@ -1365,8 +1299,7 @@ Module Z80Cpu
                 [Xor](RegL)
 
             Case &HAE 'XOR (HL)
-                tv = (RegH * 256) + RegL
-                [Xor](readM(tv))
+                [Xor](readM((RegH * 256) + RegL))
 
             Case &HAF 'XOR A
                 [Xor](Accumulator)
@@ -1390,8 +1323,7 @@ Module Z80Cpu
                 [Or](RegL)
 
             Case &HB6 'OR (HL)
-                tv = (RegH * 256) + RegL
-                [Or](readM(tv))
+                [Or](readM((RegH * 256) + RegL))
 
             Case &HB7 'OR A
                 [Or](Accumulator)
@@ -1415,8 +1347,7 @@ Module Z80Cpu
                 Compare(RegL)
 
             Case &HBE 'CP (HL)
-                tv = (RegH * 256) + RegL
-                Compare(readM(tv))
+                Compare(readM((RegH * 256) + RegL))
 
             Case &HBF 'CP A
                 Compare(Accumulator)
@@ -1479,11 +1410,9 @@ Module Z80Cpu
                     Case 6
                         ' The (HL) forms read the byte into a scratch field, operate on that copy,
                         ' and write it back through WriteM at the same address.
-                        tv = (RegH * 256) + RegL
-                        memptr = readM(tv)
+                        memptr = readM((RegH * 256) + RegL)
                         RotateLeftCircular(memptr)
-                        tv = (RegH * 256) + RegL
-                        WriteM(tv, memptr)
+                        WriteM((RegH * 256) + RegL, memptr)
                     Case 7 : RotateLeftCircular(Accumulator)
                     Case 8 : RotateRightCircular(RegB)
                     Case 9 : RotateRightCircular(RegC)
@@ -1492,11 +1421,9 @@ Module Z80Cpu
                     Case &HC : RotateRightCircular(RegH)
                     Case &HD : RotateRightCircular(RegL)
                     Case &HE
-                        tv = (RegH * 256) + RegL
-                        memptr = readM(tv)
+                        memptr = readM((RegH * 256) + RegL)
                         RotateRightCircular(memptr)
-                        tv = (RegH * 256) + RegL
-                        WriteM(tv, memptr)
+                        WriteM((RegH * 256) + RegL, memptr)
                     Case &HF : RotateRightCircular(Accumulator)
                     Case &H10 : RotateLeftThroughCarry(RegB)
                     Case &H11 : RotateLeftThroughCarry(RegC)
@@ -1505,11 +1432,9 @@ Module Z80Cpu
                     Case &H14 : RotateLeftThroughCarry(RegH)
                     Case &H15 : RotateLeftThroughCarry(RegL)
                     Case &H16
-                        tv = (RegH * 256) + RegL
-                        memptr = readM(tv)
+                        memptr = readM((RegH * 256) + RegL)
                         RotateLeftThroughCarry(memptr)
-                        tv = (RegH * 256) + RegL
-                        WriteM(tv, memptr)
+                        WriteM((RegH * 256) + RegL, memptr)
                     Case &H17 : RotateLeftThroughCarry(Accumulator)
                     Case &H18 : RotateRightThroughCarry(RegB)
                     Case &H19 : RotateRightThroughCarry(RegC)
@@ -1518,13 +1443,11 @@ Module Z80Cpu
                     Case &H1C : RotateRightThroughCarry(RegH)
                     Case &H1D : RotateRightThroughCarry(RegL)
                     Case &H1E
-                        tv = (RegH * 256) + RegL
                         ' memval is reused here to hold the byte at HL. The Select has already
                         ' dispatched on the prefixed byte, and nothing later reads it.
-                        memval = readM(tv)
+                        memval = readM((RegH * 256) + RegL)
                         RotateRightThroughCarry(memval)
-                        tv = (RegH * 256) + RegL
-                        WriteM(tv, memval)
+                        WriteM((RegH * 256) + RegL, memval)
                     Case &H1F : RotateRightThroughCarry(Accumulator)
                     Case &H20 : ShiftLeftArithmetic(RegB)
                     Case &H21 : ShiftLeftArithmetic(RegC)
@@ -1533,11 +1456,9 @@ Module Z80Cpu
                     Case &H24 : ShiftLeftArithmetic(RegH)
                     Case &H25 : ShiftLeftArithmetic(RegL)
                     Case &H26
-                        tv = (RegH * 256) + RegL
-                        memval = readM(tv)
+                        memval = readM((RegH * 256) + RegL)
                         ShiftLeftArithmetic(memval)
-                        tv = (RegH * 256) + RegL
-                        WriteM(tv, memval)
+                        WriteM((RegH * 256) + RegL, memval)
                     Case &H27 : ShiftLeftArithmetic(Accumulator)
                     Case &H28 : ShiftRightArithmetic(RegB)
                     Case &H29 : ShiftRightArithmetic(RegC)
@@ -1546,11 +1467,9 @@ Module Z80Cpu
                     Case &H2C : ShiftRightArithmetic(RegH)
                     Case &H2D : ShiftRightArithmetic(RegL)
                     Case &H2E
-                        tv = (RegH * 256) + RegL
-                        memval = readM(tv)
+                        memval = readM((RegH * 256) + RegL)
                         ShiftRightArithmetic(memval)
-                        tv = (RegH * 256) + RegL
-                        WriteM(tv, memval)
+                        WriteM((RegH * 256) + RegL, memval)
                     Case &H2F : ShiftRightArithmetic(Accumulator)
                     Case &H30 : SwapNibbles(RegB)
                     Case &H31 : SwapNibbles(RegC)
@@ -1559,11 +1478,9 @@ Module Z80Cpu
                     Case &H34 : SwapNibbles(RegH)
                     Case &H35 : SwapNibbles(RegL)
                     Case &H36
-                        tv = (RegH * 256) + RegL
-                        memval = readM(tv)
+                        memval = readM((RegH * 256) + RegL)
                         SwapNibbles(memval)
-                        tv = (RegH * 256) + RegL
-                        WriteM(tv, memval)
+                        WriteM((RegH * 256) + RegL, memval)
                     Case &H37 : SwapNibbles(Accumulator)
                     Case &H38 : ShiftRightLogical(RegB)
                     Case &H39 : ShiftRightLogical(RegC)
@@ -1572,11 +1489,9 @@ Module Z80Cpu
                     Case &H3C : ShiftRightLogical(RegH)
                     Case &H3D : ShiftRightLogical(RegL)
                     Case &H3E
-                        tv = (RegH * 256) + RegL
-                        memval = readM(tv)
+                        memval = readM((RegH * 256) + RegL)
                         ShiftRightLogical(memval)
-                        tv = (RegH * 256) + RegL
-                        WriteM(tv, memval)
+                        WriteM((RegH * 256) + RegL, memval)
                     Case &H3F : ShiftRightLogical(Accumulator)
                     Case Else
                         ' &HC7 keeps the operation group (top two bits) and the register (low
@@ -1593,8 +1508,7 @@ Module Z80Cpu
                             Case &H45 : TestBit(RegL, BITT(memval And &H38))
                             ' BIT on (HL) only reads the byte; nothing is written back.
                             Case &H46
-                                tv = (RegH * 256) + RegL
-                                memptr = readM(tv)
+                                memptr = readM((RegH * 256) + RegL)
                                 TestBit(memptr, BITT(memval And &H38))
                             Case &H47 : TestBit(Accumulator, BITT(memval And &H38))
                             Case &H80 : ResetBit(RegB, SETT(memval And &H38))
@@ -1604,11 +1518,9 @@ Module Z80Cpu
                             Case &H84 : ResetBit(RegH, SETT(memval And &H38))
                             Case &H85 : ResetBit(RegL, SETT(memval And &H38))
                             Case &H86
-                                tv = (RegH * 256) + RegL
-                                memptr = readM(tv)
+                                memptr = readM((RegH * 256) + RegL)
                                 ResetBit(memptr, SETT(memval And &H38))
-                                tv = (RegH * 256) + RegL
-                                WriteM(tv, memptr)
+                                WriteM((RegH * 256) + RegL, memptr)
                             Case &H87 : ResetBit(Accumulator, SETT(memval And &H38))
                             Case &HC0 : SetBit(RegB, BITT(memval And &H38))
                             Case &HC1 : SetBit(RegC, BITT(memval And &H38))
@@ -1617,11 +1529,9 @@ Module Z80Cpu
                             Case &HC4 : SetBit(RegH, BITT(memval And &H38))
                             Case &HC5 : SetBit(RegL, BITT(memval And &H38))
                             Case &HC6
-                                tv = (RegH * 256) + RegL
-                                memptr = readM(tv)
+                                memptr = readM((RegH * 256) + RegL)
                                 SetBit(memptr, BITT(memval And &H38))
-                                tv = (RegH * 256) + RegL
-                                WriteM(tv, memptr)
+                                WriteM((RegH * 256) + RegL, memptr)
                             Case &HC7 : SetBit(Accumulator, BITT(memval And &H38))
                         End Select
                 End Select
@@ -1691,16 +1601,14 @@ Module Z80Cpu
             Case &HE0 'LD (FF00+n),A
                 ' &HFF00 + n reaches only &HFF00 to &HFFFF. Example: n = &H0F gives &HFF0F, the
                 ' request byte IntReq reads.
-                tv = &HFF00 + pb()
-                WriteM(tv, Accumulator)
+                WriteM(&HFF00 + pb(), Accumulator)
 
             Case &HE1 'POP HL
                 Pop(RegL)
                 Pop(RegH)
 
             Case &HE2 'LD (FF00+C),A
-                tv = &HFF00 + RegC
-                WriteM(tv, Accumulator)
+                WriteM(&HFF00 + RegC, Accumulator)
 
             Case &HE3 'XXX
 
@@ -1720,12 +1628,10 @@ Module Z80Cpu
                 addSP(pb())
 
             Case &HE9 'JP (HL)
-                tv = (RegH * 256) + RegL
-                JumpAbsolute(tv, True)
+                JumpAbsolute((RegH * 256) + RegL, True)
 
             Case &HEA 'LD (**),A
-                tv = pw()
-                WriteM(tv, Accumulator)
+                WriteM(pw(), Accumulator)
 
             Case &HEB 'XXX
 
@@ -1740,16 +1646,14 @@ Module Z80Cpu
                 Restart(&H28)
 
             Case &HF0 'LD A,(FF00+n)
-                tv = &HFF00 + pb()
-                Accumulator = readM(tv)
+                Accumulator = readM(&HFF00 + pb())
 
             Case &HF1 'POP AF
                 Pop(FlagRegister)
                 Pop(Accumulator)
 
             Case &HF2 'LD A,(FF00+C)
-                tv = &HFF00 + RegC
-                Accumulator = readM(tv)
+                Accumulator = readM(&HFF00 + RegC)
 
             ' DI is delayed the same way. Its 2 becomes 4 on the next fetch and clears
             ' InterruptMasterEnable on the fetch after. An interrupt can therefore still be taken
@@ -1800,8 +1704,7 @@ Module Z80Cpu
                 StackPointer = (RegH * &H100) + RegL
 
             Case &HFA 'LD A,(**)
-                tv = pw()
-                Accumulator = readM(tv)
+                Accumulator = readM(pw())
 
             ' EI takes effect only after the ime_stat delay handled at the top of this routine,
             ' not here.
@@ -1830,7 +1733,6 @@ Module Z80Cpu
     ''' Opcodes with no instruction reach Debugger.Break.
     ''' </summary>
     Sub RunCycles2()
-        Dim tv As Integer
 
         memval = pb()
         Clcount += CpuCycleTable(memval)
@@ -1884,8 +1786,7 @@ Module Z80Cpu
                                         ime_stat = 1
                                     Else
                                         'LD A,(**)
-                                        tv = pw()
-                                        Accumulator = readM(tv)
+                                        Accumulator = readM(pw())
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -1940,8 +1841,7 @@ Module Z80Cpu
                                         ime_stat = 2
                                     Else
                                         'LD A,(FF00+C)
-                                        tv = &HFF00 + RegC
-                                        Accumulator = readM(tv)
+                                        Accumulator = readM(&HFF00 + RegC)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -1949,8 +1849,7 @@ Module Z80Cpu
                                         Pop(Accumulator)
                                     Else
                                         'LD A,(FF00+n)
-                                        tv = &HFF00 + pb()
-                                        Accumulator = readM(tv)
+                                        Accumulator = readM(&HFF00 + pb())
                                     End If
                                 End If
                             End If
@@ -1979,14 +1878,12 @@ Module Z80Cpu
                                         Debugger.Break()
                                     Else
                                         'LD (**),A
-                                        tv = pw()
-                                        WriteM(tv, Accumulator)
+                                        WriteM(pw(), Accumulator)
                                     End If
                                 Else
                                     If memval And 1 Then
                                         'JP (HL)
-                                        tv = (RegH * 256) + RegL
-                                        JumpAbsolute(tv, True)
+                                        JumpAbsolute((RegH * 256) + RegL, True)
                                     Else
                                         addSP(pb()) 'ADD SP,*
                                     End If
@@ -2016,8 +1913,7 @@ Module Z80Cpu
                                         Debugger.Break()
                                     Else
                                         'LD (FF00+C),A
-                                        tv = &HFF00 + RegC
-                                        WriteM(tv, Accumulator)
+                                        WriteM(&HFF00 + RegC, Accumulator)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2025,8 +1921,7 @@ Module Z80Cpu
                                         Pop(RegH)
                                     Else
                                         'LD (FF00+n),A
-                                        tv = &HFF00 + pb()
-                                        WriteM(tv, Accumulator)
+                                        WriteM(&HFF00 + pb(), Accumulator)
                                     End If
                                 End If
                             End If
@@ -2130,11 +2025,9 @@ Module Z80Cpu
                                             Case 4 : RotateLeftCircular(RegH)
                                             Case 5 : RotateLeftCircular(RegL)
                                             Case 6
-                                                tv = (RegH * 256) + RegL
-                                                memptr = readM(tv)
+                                                memptr = readM((RegH * 256) + RegL)
                                                 RotateLeftCircular(memptr)
-                                                tv = (RegH * 256) + RegL
-                                                WriteM(tv, memptr)
+                                                WriteM((RegH * 256) + RegL, memptr)
                                             Case 7 : RotateLeftCircular(Accumulator)
                                             Case 8 : RotateRightCircular(RegB)
                                             Case 9 : RotateRightCircular(RegC)
@@ -2143,11 +2036,9 @@ Module Z80Cpu
                                             Case &HC : RotateRightCircular(RegH)
                                             Case &HD : RotateRightCircular(RegL)
                                             Case &HE
-                                                tv = (RegH * 256) + RegL
-                                                memptr = readM(tv)
+                                                memptr = readM((RegH * 256) + RegL)
                                                 RotateRightCircular(memptr)
-                                                tv = (RegH * 256) + RegL
-                                                WriteM(tv, memptr)
+                                                WriteM((RegH * 256) + RegL, memptr)
                                             Case &HF : RotateRightCircular(Accumulator)
                                             Case &H10 : RotateLeftThroughCarry(RegB)
                                             Case &H11 : RotateLeftThroughCarry(RegC)
@@ -2156,11 +2047,9 @@ Module Z80Cpu
                                             Case &H14 : RotateLeftThroughCarry(RegH)
                                             Case &H15 : RotateLeftThroughCarry(RegL)
                                             Case &H16
-                                                tv = (RegH * 256) + RegL
-                                                memptr = readM(tv)
+                                                memptr = readM((RegH * 256) + RegL)
                                                 RotateLeftThroughCarry(memptr)
-                                                tv = (RegH * 256) + RegL
-                                                WriteM(tv, memptr)
+                                                WriteM((RegH * 256) + RegL, memptr)
                                             Case &H17 : RotateLeftThroughCarry(Accumulator)
                                             Case &H18 : RotateRightThroughCarry(RegB)
                                             Case &H19 : RotateRightThroughCarry(RegC)
@@ -2169,11 +2058,9 @@ Module Z80Cpu
                                             Case &H1C : RotateRightThroughCarry(RegH)
                                             Case &H1D : RotateRightThroughCarry(RegL)
                                             Case &H1E
-                                                tv = (RegH * 256) + RegL
-                                                memval = readM(tv)
+                                                memval = readM((RegH * 256) + RegL)
                                                 RotateRightThroughCarry(memval)
-                                                tv = (RegH * 256) + RegL
-                                                WriteM(tv, memval)
+                                                WriteM((RegH * 256) + RegL, memval)
                                             Case &H1F : RotateRightThroughCarry(Accumulator)
                                             Case &H20 : ShiftLeftArithmetic(RegB)
                                             Case &H21 : ShiftLeftArithmetic(RegC)
@@ -2182,11 +2069,9 @@ Module Z80Cpu
                                             Case &H24 : ShiftLeftArithmetic(RegH)
                                             Case &H25 : ShiftLeftArithmetic(RegL)
                                             Case &H26
-                                                tv = (RegH * 256) + RegL
-                                                memval = readM(tv)
+                                                memval = readM((RegH * 256) + RegL)
                                                 ShiftLeftArithmetic(memval)
-                                                tv = (RegH * 256) + RegL
-                                                WriteM(tv, memval)
+                                                WriteM((RegH * 256) + RegL, memval)
                                             Case &H27 : ShiftLeftArithmetic(Accumulator)
                                             Case &H28 : ShiftRightArithmetic(RegB)
                                             Case &H29 : ShiftRightArithmetic(RegC)
@@ -2195,11 +2080,9 @@ Module Z80Cpu
                                             Case &H2C : ShiftRightArithmetic(RegH)
                                             Case &H2D : ShiftRightArithmetic(RegL)
                                             Case &H2E
-                                                tv = (RegH * 256) + RegL
-                                                memval = readM(tv)
+                                                memval = readM((RegH * 256) + RegL)
                                                 ShiftRightArithmetic(memval)
-                                                tv = (RegH * 256) + RegL
-                                                WriteM(tv, memval)
+                                                WriteM((RegH * 256) + RegL, memval)
                                             Case &H2F : ShiftRightArithmetic(Accumulator)
                                             Case &H30 : SwapNibbles(RegB)
                                             Case &H31 : SwapNibbles(RegC)
@@ -2208,11 +2091,9 @@ Module Z80Cpu
                                             Case &H34 : SwapNibbles(RegH)
                                             Case &H35 : SwapNibbles(RegL)
                                             Case &H36
-                                                tv = (RegH * 256) + RegL
-                                                memval = readM(tv)
+                                                memval = readM((RegH * 256) + RegL)
                                                 SwapNibbles(memval)
-                                                tv = (RegH * 256) + RegL
-                                                WriteM(tv, memval)
+                                                WriteM((RegH * 256) + RegL, memval)
                                             Case &H37 : SwapNibbles(Accumulator)
                                             Case &H38 : ShiftRightLogical(RegB)
                                             Case &H39 : ShiftRightLogical(RegC)
@@ -2221,11 +2102,9 @@ Module Z80Cpu
                                             Case &H3C : ShiftRightLogical(RegH)
                                             Case &H3D : ShiftRightLogical(RegL)
                                             Case &H3E
-                                                tv = (RegH * 256) + RegL
-                                                memval = readM(tv)
+                                                memval = readM((RegH * 256) + RegL)
                                                 ShiftRightLogical(memval)
-                                                tv = (RegH * 256) + RegL
-                                                WriteM(tv, memval)
+                                                WriteM((RegH * 256) + RegL, memval)
                                             Case &H3F : ShiftRightLogical(Accumulator)
                                             Case Else
                                                 Select Case (memval And &HC7)
@@ -2236,8 +2115,7 @@ Module Z80Cpu
                                                     Case &H44 : TestBit(RegH, BITT(memval And &H38))
                                                     Case &H45 : TestBit(RegL, BITT(memval And &H38))
                                                     Case &H46
-                                                        tv = (RegH * 256) + RegL
-                                                        memptr = readM(tv)
+                                                        memptr = readM((RegH * 256) + RegL)
                                                         TestBit(memptr, BITT(memval And &H38))
                                                     Case &H47 : TestBit(Accumulator, BITT(memval And &H38))
                                                     Case &H80 : ResetBit(RegB, SETT(memval And &H38))
@@ -2247,11 +2125,9 @@ Module Z80Cpu
                                                     Case &H84 : ResetBit(RegH, SETT(memval And &H38))
                                                     Case &H85 : ResetBit(RegL, SETT(memval And &H38))
                                                     Case &H86
-                                                        tv = (RegH * 256) + RegL
-                                                        memptr = readM(tv)
+                                                        memptr = readM((RegH * 256) + RegL)
                                                         ResetBit(memptr, SETT(memval And &H38))
-                                                        tv = (RegH * 256) + RegL
-                                                        WriteM(tv, memptr)
+                                                        WriteM((RegH * 256) + RegL, memptr)
                                                     Case &H87 : ResetBit(Accumulator, SETT(memval And &H38))
                                                     Case &HC0 : SetBit(RegB, BITT(memval And &H38))
                                                     Case &HC1 : SetBit(RegC, BITT(memval And &H38))
@@ -2260,11 +2136,9 @@ Module Z80Cpu
                                                     Case &HC4 : SetBit(RegH, BITT(memval And &H38))
                                                     Case &HC5 : SetBit(RegL, BITT(memval And &H38))
                                                     Case &HC6
-                                                        tv = (RegH * 256) + RegL
-                                                        memptr = readM(tv)
+                                                        memptr = readM((RegH * 256) + RegL)
                                                         SetBit(memptr, BITT(memval And &H38))
-                                                        tv = (RegH * 256) + RegL
-                                                        WriteM(tv, memptr)
+                                                        WriteM((RegH * 256) + RegL, memptr)
                                                     Case &HC7 : SetBit(Accumulator, BITT(memval And &H38))
                                                 End Select
                                         End Select
@@ -2325,8 +2199,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         Compare(Accumulator) 'CP A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        Compare(readM(tv)) 'CP (HL)
+                                        Compare(readM((RegH * 256) + RegL)) 'CP (HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2356,8 +2229,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         [Or](Accumulator) 'OR A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        [Or](readM(tv)) 'OR (HL)
+                                        [Or](readM((RegH * 256) + RegL)) 'OR (HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2389,8 +2261,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         [Xor](Accumulator) 'XOR A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        [Xor](readM(tv)) 'XOR (HL)
+                                        [Xor](readM((RegH * 256) + RegL)) 'XOR (HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2420,8 +2291,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         [And](Accumulator) 'AND A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        [And](readM(tv)) 'AND (HL)
+                                        [And](readM((RegH * 256) + RegL)) 'AND (HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2455,8 +2325,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         SubtractWithCarry(Accumulator) 'SBC A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        SubtractWithCarry(readM(tv)) 'SBC (HL)
+                                        SubtractWithCarry(readM((RegH * 256) + RegL)) 'SBC (HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2486,8 +2355,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         Subtract(Accumulator) 'SUB A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        Subtract(readM(tv)) 'SUB (HL)
+                                        Subtract(readM((RegH * 256) + RegL)) 'SUB (HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2519,8 +2387,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         AddWithCarry(Accumulator) 'ADC A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        AddWithCarry(readM(tv)) 'ADC (HL)
+                                        AddWithCarry(readM((RegH * 256) + RegL)) 'ADC (HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2550,8 +2417,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         Add(Accumulator) 'ADD A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        Add(readM(tv)) 'ADD (HL)
+                                        Add(readM((RegH * 256) + RegL)) 'ADD (HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2590,8 +2456,7 @@ Module Z80Cpu
                                 If memval And 2 Then
                                     ' &H7F (LD A,A) needs no work, so only &H7E loads here.
                                     If (memval And 1) = 0 Then
-                                        tv = (RegH * 256) + RegL
-                                        Accumulator = readM(tv) 'LD A,(HL)
+                                        Accumulator = readM((RegH * 256) + RegL) 'LD A,(HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2619,8 +2484,7 @@ Module Z80Cpu
                             If memval And 4 Then
                                 If memval And 2 Then
                                     If memval And 1 Then
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, Accumulator) 'LD (HL),A
+                                        WriteM((RegH * 256) + RegL, Accumulator) 'LD (HL),A
                                     Else
                                         ' &H76, which would be LD (HL),(HL) by its bit pattern, is
                                         ' HALT.
@@ -2628,29 +2492,23 @@ Module Z80Cpu
                                     End If
                                 Else
                                     If memval And 1 Then
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, RegL) 'LD (HL),L
+                                        WriteM((RegH * 256) + RegL, RegL) 'LD (HL),L
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, RegH) 'LD (HL),H
+                                        WriteM((RegH * 256) + RegL, RegH) 'LD (HL),H
                                     End If
                                 End If
                             Else
                                 If memval And 2 Then
                                     If memval And 1 Then
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, RegE) 'LD (HL),E
+                                        WriteM((RegH * 256) + RegL, RegE) 'LD (HL),E
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, RegD) 'LD (HL),D
+                                        WriteM((RegH * 256) + RegL, RegD) 'LD (HL),D
                                     End If
                                 Else
                                     If memval And 1 Then
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, RegC) 'LD (HL),C
+                                        WriteM((RegH * 256) + RegL, RegC) 'LD (HL),C
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, RegB) 'LD (HL),B
+                                        WriteM((RegH * 256) + RegL, RegB) 'LD (HL),B
                                     End If
                                 End If
                             End If
@@ -2662,8 +2520,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         RegL = Accumulator 'LD L,A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        RegL = readM(tv) 'LD L,(HL)
+                                        RegL = readM((RegH * 256) + RegL) 'LD L,(HL)
                                     End If
                                 Else
                                     ' &H6D (LD L,L) needs no work, so only &H6C is handled.
@@ -2692,8 +2549,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         RegH = Accumulator 'LD H,A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        RegH = readM(tv) 'LD H,(HL)
+                                        RegH = readM((RegH * 256) + RegL) 'LD H,(HL)
                                     End If
                                 Else
                                     ' &H64 (LD H,H) needs no work, so only &H65 is handled.
@@ -2726,8 +2582,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         RegE = Accumulator 'LD E,A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        RegE = readM(tv) 'LD E,(HL)
+                                        RegE = readM((RegH * 256) + RegL) 'LD E,(HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2756,8 +2611,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         RegD = Accumulator 'LD D,A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        RegD = readM(tv) 'LD D,(HL)
+                                        RegD = readM((RegH * 256) + RegL) 'LD D,(HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2788,8 +2642,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         RegC = Accumulator 'LD C,A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        RegC = readM(tv) 'LD C,(HL)
+                                        RegC = readM((RegH * 256) + RegL) 'LD C,(HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2818,8 +2671,7 @@ Module Z80Cpu
                                     If memval And 1 Then
                                         RegB = Accumulator 'LD B,A
                                     Else
-                                        tv = (RegH * 256) + RegL
-                                        RegB = readM(tv) 'LD B,(HL)
+                                        RegB = readM((RegH * 256) + RegL) 'LD B,(HL)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -2876,8 +2728,7 @@ Module Z80Cpu
                                         If StackPointer = -1 Then StackPointer = &HFFFF
                                     Else
                                         'LD A,(HL-)
-                                        tv = (RegH * 256) + RegL
-                                        Accumulator = readM(tv)
+                                        Accumulator = readM((RegH * 256) + RegL)
                                         Decrement16(RegH, RegL)
                                     End If
                                 Else
@@ -2898,24 +2749,19 @@ Module Z80Cpu
                                         setH(0)
                                     Else
                                         'LD (HL),n
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, pb())
+                                        WriteM((RegH * 256) + RegL, pb())
                                     End If
                                 Else
                                     If memval And 1 Then
                                         'DEC (HL)
-                                        tv = (RegH * 256) + RegL
-                                        memptr = readM(tv)
+                                        memptr = readM((RegH * 256) + RegL)
                                         Decrement(memptr)
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, memptr)
+                                        WriteM((RegH * 256) + RegL, memptr)
                                     Else
                                         'INC (HL)
-                                        tv = (RegH * 256) + RegL
-                                        memptr = readM(tv)
+                                        memptr = readM((RegH * 256) + RegL)
                                         Increment(memptr)
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, memptr)
+                                        WriteM((RegH * 256) + RegL, memptr)
                                     End If
                                 End If
                             Else
@@ -2924,8 +2770,7 @@ Module Z80Cpu
                                         StackPointer = (StackPointer + 1) And &HFFFF 'INC SP
                                     Else
                                         'LD (HL-),A
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, Accumulator)
+                                        WriteM((RegH * 256) + RegL, Accumulator)
                                         Decrement16(RegH, RegL)
                                     End If
                                 Else
@@ -2959,8 +2804,7 @@ Module Z80Cpu
                                         Decrement16(RegH, RegL) 'DEC HL
                                     Else
                                         'LD A,(HL+)
-                                        tv = (RegH * 256) + RegL
-                                        Accumulator = readM(tv)
+                                        Accumulator = readM((RegH * 256) + RegL)
                                         Increment16(RegH, RegL)
                                     End If
                                 Else
@@ -2992,8 +2836,7 @@ Module Z80Cpu
                                         Increment16(RegH, RegL) 'INC HL
                                     Else
                                         'LD (HL+),A
-                                        tv = (RegH * 256) + RegL
-                                        WriteM(tv, Accumulator)
+                                        WriteM((RegH * 256) + RegL, Accumulator)
                                         Increment16(RegH, RegL)
                                     End If
                                 Else
@@ -3031,8 +2874,7 @@ Module Z80Cpu
                                         Decrement16(RegD, RegE) 'DEC DE
                                     Else
                                         'LD A,(DE)
-                                        tv = (RegD * 256) + RegE
-                                        Accumulator = readM(tv)
+                                        Accumulator = readM((RegD * 256) + RegE)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -3063,8 +2905,7 @@ Module Z80Cpu
                                         Increment16(RegD, RegE) 'INC DE
                                     Else
                                         'LD (DE),A
-                                        tv = (RegD * 256) + RegE
-                                        WriteM(tv, Accumulator)
+                                        WriteM((RegD * 256) + RegE, Accumulator)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -3108,8 +2949,7 @@ Module Z80Cpu
                                         Decrement16(RegB, RegC) 'DEC BC
                                     Else
                                         'LD A,(BC)
-                                        tv = (RegB * 256) + RegC
-                                        Accumulator = readM(tv)
+                                        Accumulator = readM((RegB * 256) + RegC)
                                     End If
                                 Else
                                     If memval And 1 Then
@@ -3143,8 +2983,7 @@ Module Z80Cpu
                                         Increment16(RegB, RegC) 'INC BC
                                     Else
                                         'LD (BC),A
-                                        tv = (RegB * 256) + RegC
-                                        WriteM(tv, Accumulator)
+                                        WriteM((RegB * 256) + RegC, Accumulator)
                                     End If
                                 Else
                                     ' &H00 is NOP, so only &H01 does anything here.

@@ -72,7 +72,7 @@ Friend Class frmCheat
 		On Error GoTo 1
 		
 		' give the new address; Cancel or an empty answer fails the conversion and keeps the old one
-		cheats(lstAdr.SelectedIndex).Address = CInt(InputBox("Give a new address (old was " & CInt(cheats(lstAdr.SelectedIndex).Address) & " ) ", "Cheats", ""))
+		cheats(lstAdr.SelectedIndex).Address = CInt(InputBox("Give a new address (old was " & cheats(lstAdr.SelectedIndex).Address & " ) ", "Cheats", ""))
 		
 		' update lists
 		Call UpdateList(Me.lstAdr, cheats)

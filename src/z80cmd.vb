@@ -79,7 +79,7 @@ Module z80cmd
     End Sub
     'Shifts'
     Public Sub ShiftLeftArithmetic(ByRef reg8 As Integer)           ' L shift with bit copy
-        setC(CInt((reg8 And 128) = 128))
+        setC((reg8 And 128) = 128)
         reg8 = ((reg8 * 2) And 255)
         setZ(CByte(reg8 = 0))
         setH(0)
@@ -87,7 +87,7 @@ Module z80cmd
     End Sub
 
     Public Sub ShiftRightArithmetic(ByRef reg8 As Integer)           ' R shift with bit copy
-        setC(CInt((reg8 And 1) = 1))
+        setC((reg8 And 1) = 1)
         ' Bit 7 is ORed back so the sign bit stays put, e.g. 129 becomes 64 Or 128 = 192.
         reg8 = ((reg8 \ 2) Or (reg8 And 128))
         setZ(CByte(reg8 = 0))
@@ -95,7 +95,7 @@ Module z80cmd
         setN(0)
     End Sub
     Public Sub ShiftRightLogical(ByRef reg8 As Integer)           ' R shift without bit copy
-        setC(CInt((reg8 And 1) = 1))
+        setC((reg8 And 1) = 1)
         reg8 = (reg8 \ 2)
         setZ(CByte(reg8 = 0))
         setH(0)
@@ -233,8 +233,8 @@ Module z80cmd
         tmp_val = StackPointer + Value
         tmp_val = (tmp_val And 65535)
         ' Carry and half-carry come out of bits 7 and 3 of the low byte.
-        setC(((StackPointer Xor CInt(Value) Xor tmp_val) And 256) > 0)
-        setH(CByte(((StackPointer Xor CInt(Value) Xor tmp_val) And 16) > 0))
+        setC(((StackPointer Xor Value Xor tmp_val) And 256) > 0)
+        setH(CByte(((StackPointer Xor Value Xor tmp_val) And 16) > 0))
         StackPointer = tmp_val
         setZ(0)
         setN(0)
@@ -373,16 +373,14 @@ Module z80cmd
         If cc Then
             ' The low byte sits at the lower address because it was pushed last.
             Dim b As Integer = readM(StackPointer)
-            Dim tadr As Integer = StackPointer + 1
-            Dim a As Integer = readM(tadr)
+            Dim a As Integer = readM(StackPointer + 1)
             ProgramCounter = b + (a * 256)
             StackPointer += 2
         End If
     End Sub
     Public Sub ReturnFromInterrupt()
         Dim b As Integer = readM(StackPointer)
-        Dim tadr As Integer = StackPointer + 1
-        Dim a As Integer = readM(tadr)
+        Dim a As Integer = readM(StackPointer + 1)
         ProgramCounter = b + (a * 256)
         StackPointer += 2
         ' Re-enables the interrupts that Halt masked when it dispatched.
