@@ -13,13 +13,13 @@ Module Graphics
                 SkipFrame = True
                 If LowFramePending Then
                     Do
-                        ' Busy-waits until (CurEnd - curStart) / curFreq reaches 16.4. curStart is
+                        ' Busy-waits until (CurEnd - curStart) / curFreq reaches delay. curStart is
                         ' only read here, so the caller must mark the start of the frame. DoEvents
                         ' keeps the form answering input during the wait.
                         QueryPerformanceCounter(CurEnd)
                         dblResult = (CurEnd - curStart) / curFreq
                         Application.DoEvents()
-                    Loop While dblResult < 16.4
+                    Loop While dblResult < delay
                 End If
                 Exit Sub
             End If
@@ -31,7 +31,7 @@ Module Graphics
                         QueryPerformanceCounter(CurEnd)
                         dblResult = (CurEnd - curStart) / curFreq
                         Application.DoEvents()
-                    Loop While dblResult < 16.4
+                    Loop While dblResult < delay
                 End If
                 Exit Sub
             End If
@@ -40,9 +40,8 @@ Module Graphics
         ' The back buffer is filled through a GDI device context, which must be released before
         ' the surface is copied to primary.
         desthdc = DirectXHost.backbuffer.GetDc()
-        ' Copies the 160 x 144 vram array unscaled, using BitmapInfoData as its format. &HCC0020
-        ' is the GDI SRCCOPY raster operation.
-        StretchDIBits(desthdc.ToInt32, 0, 0, 160, 144, 0, 0, 160, 144, vram(0, 0), BitmapInfoData, 0, &HCC0020)
+        ' Copies the 160 x 144 vram array unscaled, using BitmapInfoData as its format.
+        StretchDIBits(desthdc.ToInt32, 0, 0, 160, 144, 0, 0, 160, 144, vram(0, 0), BitmapInfoData, 0, vbSrcCopy)
         DirectXHost.backbuffer.ReleaseDc(desthdc)
         ' DoNotWait with Async keeps the copy to the window rectangle from blocking on a busy
         ' blitter.
@@ -54,7 +53,7 @@ Module Graphics
                 QueryPerformanceCounter(CurEnd)
                 dblResult = (CurEnd - curStart) / curFreq
                 Application.DoEvents()
-            Loop While dblResult < 16.4
+            Loop While dblResult < delay
         End If
     End Sub
     '
@@ -699,13 +698,11 @@ Module Graphics
             ' colour 1. colid2(t, i, 0) has only the high-plane bit set, colour 2.
             colid2(target, 0, j) = colid(col And 8, col And 4)
             j *= 2
-            j += 0
         Loop While j <= 128
         i = 1
         Do
             colid2(target, i, 0) = colid(col And 32, col And 16)
             i *= 2
-            i += 0
         Loop While i <= 128
         i = 1
         Do
@@ -713,10 +710,8 @@ Module Graphics
             Do
                 colid2(target, i, j) = colid(col And 128, col And 64)
                 j *= 2
-                j += 0
             Loop While j <= 128
             i *= 2
-            i += 0
         Loop While i <= 128
     End Sub
 

@@ -352,7 +352,7 @@ Module Z80Cpu
                 ' Input is polled once per frame. At most one window message is removed and
                 ' dispatched per frame; within this loop, messages are handled only here.
                 CheckKeys()
-                If PeekMessage(message, 0, 0, 0, 1) <> 0 Then
+                If PeekMessage(message, 0, 0, 0, PM_REMOVE) <> 0 Then
                     TranslateMessage(message)
                     DispatchMessage(message)
                 End If
