@@ -11,7 +11,7 @@ Module Graphics
         If fmode = 0 Then 'frame skip
             If FPS Mod fskip > 0 Then
                 SkipFrame = True
-                If LowFramePending Then
+                If LimitFps Then
                     Do
                         ' Busy-waits until (CurEnd - curStart) / curFreq reaches delay. curStart is
                         ' only read here, so the caller must mark the start of the frame. DoEvents
@@ -26,7 +26,7 @@ Module Graphics
         Else
             If (FPS Mod fskip) = 0 Then
                 SkipFrame = True
-                If LowFramePending Then
+                If LimitFps Then
                     Do
                         QueryPerformanceCounter(CurEnd)
                         dblResult = (CurEnd - curStart) / curFreq
@@ -48,7 +48,7 @@ Module Graphics
         DirectXHost.primary.Draw(frmmain.Instance.getrect(), DirectXHost.backbuffer, Microsoft.DirectX.DirectDraw.DrawFlags.DoNotWait Or Microsoft.DirectX.DirectDraw.DrawFlags.Async)
         ' SkipFrame is cleared only once a frame has been presented.
         SkipFrame = False
-        If LowFramePending Then
+        If LimitFps Then
             Do
                 QueryPerformanceCounter(CurEnd)
                 dblResult = (CurEnd - curStart) / curFreq
@@ -287,7 +287,7 @@ Module Graphics
                     ' chooses colid2 table 1 or 2, and table 0 stays with background and window.
                     spat = -((Memory.readM(tilemap + 3) And &H10) > 0) + 1
 
-                    VideoFlag = RAM(tilemap + 3)(0) And &H20
+                    SpriteFlipX = RAM(tilemap + 3)(0) And &H20
                     memptr = &H8000 + tileptr
                     If (RAM(tilemap + 3)(0) And &H40) Then
                         memptr = memptr + (SpriteY * 2) - ((curline - ScreenY) * 2)
@@ -296,12 +296,12 @@ Module Graphics
                     End If
                     ' MirrorBuffer reverses both bytes for a sideways flip, while pixels are still
                     ' written from ScreenX + 7 downward.
-                    If VideoFlag Then
-                        MoveValue1 = MirrorBuffer(RAM(memptr + 1)(VramMode))
-                        MoveValue2 = MirrorBuffer(RAM(memptr)(VramMode))
+                    If SpriteFlipX Then
+                        MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                        MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
                     Else
-                        MoveValue1 = RAM(memptr + 1)(VramMode)
-                        MoveValue2 = RAM(memptr)(VramMode)
+                        MoveValue1 = RAM(memptr + 1)(TileBank)
+                        MoveValue2 = RAM(memptr)(TileBank)
                     End If
 
                     ' colidx is only tested for zero, and a zero pixel is transparent and leaves
@@ -332,32 +332,32 @@ Module Graphics
                         If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                     Else
                         'Check transparency
-                        ColorId2 = colid2(0, 0, 0)
+                        BackgroundColor0 = colid2(0, 0, 0)
                         ' Behind-background pixels are decided by the colour already in vram, so
                         ' any background index drawn in the same shade as index 0 also lets the
                         ' sprite show.
-                        If ScreenX < 153 Then If vram(curline, ScreenX + 7) = ColorId2 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 7) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX < 153 Then If vram(curline, ScreenX + 7) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 7) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If vram(curline, ScreenX + 6) = ColorId2 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 6) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -7 And ScreenX < 154 Then If vram(curline, ScreenX + 6) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 6) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If vram(curline, ScreenX + 5) = ColorId2 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 5) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -6 And ScreenX < 155 Then If vram(curline, ScreenX + 5) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 5) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If vram(curline, ScreenX + 4) = ColorId2 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 4) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -5 And ScreenX < 156 Then If vram(curline, ScreenX + 4) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 4) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If vram(curline, ScreenX + 3) = ColorId2 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 3) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -4 And ScreenX < 157 Then If vram(curline, ScreenX + 3) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 3) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If vram(curline, ScreenX + 2) = ColorId2 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 2) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -3 And ScreenX < 158 Then If vram(curline, ScreenX + 2) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 2) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If vram(curline, ScreenX + 1) = ColorId2 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 1) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -2 And ScreenX < 159 Then If vram(curline, ScreenX + 1) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 1) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -1 Then If vram(curline, ScreenX) = ColorId2 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -1 Then If vram(curline, ScreenX) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                     End If
 
                 End If
@@ -411,19 +411,19 @@ Module Graphics
                 bgat = RAM(tiletmp)(1)
                 ' The map entry's byte in bank 1 holds its attributes: bits 0-2 the palette, bit 3
                 ' the tile bank, bit 5 a sideways flip and bit 6 an upside-down flip.
-                ColorPalette = bgat And 7
+                PaletteNumber = bgat And 7
                 ' Records the palette's colour 0 for this tile's column so sprites with the
                 ' behind-background bit can compare against it later.
-                TileClasses(ScreenX \ 8) = GbcPalette(BackgroundPalette(ColorPalette, 0))
-                VramMode = (bgat And 8) \ 8
+                TileColor0(ScreenX \ 8) = GbcPalette(BackgroundPalette(PaletteNumber, 0))
+                TileBank = (bgat And 8) \ 8
                 FlipX = (bgat And 32) \ 32
                 FlipY = (bgat And 64) \ 64
                 ' ccid is rebuilt for every tile because each tile may name another palette. Its
                 ' two indices are the high-plane and low-plane bits of a pixel.
-                ccid(0, 0) = GbcPalette(BackgroundPalette(ColorPalette, 0))
-                ccid(0, 1) = GbcPalette(BackgroundPalette(ColorPalette, 1))
-                ccid(1, 0) = GbcPalette(BackgroundPalette(ColorPalette, 2))
-                ccid(1, 1) = GbcPalette(BackgroundPalette(ColorPalette, 3))
+                ccid(0, 0) = GbcPalette(BackgroundPalette(PaletteNumber, 0))
+                ccid(0, 1) = GbcPalette(BackgroundPalette(PaletteNumber, 1))
+                ccid(1, 0) = GbcPalette(BackgroundPalette(PaletteNumber, 2))
+                ccid(1, 1) = GbcPalette(BackgroundPalette(PaletteNumber, 3))
 
                 'End color info
                 If FlipY Then
@@ -434,11 +434,11 @@ Module Graphics
                     memptr = TileData + (tileptr) + ((yoffset And 7) * 2)
                 End If
                 If FlipX Then
-                    MoveValue1 = MirrorBuffer(RAM(memptr + 1)(VramMode))
-                    MoveValue2 = MirrorBuffer(RAM(memptr)(VramMode))
+                    MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                    MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
                 Else
-                    MoveValue1 = RAM(memptr + 1)(VramMode)
-                    MoveValue2 = RAM(memptr)(VramMode)
+                    MoveValue1 = RAM(memptr + 1)(TileBank)
+                    MoveValue2 = RAM(memptr)(TileBank)
                 End If
 
                 SpriteOriginX = (SpriteOriginX + 1) Mod 32
@@ -511,14 +511,14 @@ Module Graphics
                 Else tileptr = ((RAM(tilemap)(0) Xor &H80) * 16)
                 'Get color (GBC) information
                 bgat = RAM(tilemap)(1)
-                ColorPalette = bgat And 7
-                VramMode = (bgat And 8) \ 8
+                PaletteNumber = bgat And 7
+                TileBank = (bgat And 8) \ 8
                 FlipX = (bgat And 32) \ 32
                 FlipY = (bgat And 64) \ 64
-                ccid(0, 0) = GbcPalette(BackgroundPalette(ColorPalette, 0))
-                ccid(0, 1) = GbcPalette(BackgroundPalette(ColorPalette, 1))
-                ccid(1, 0) = GbcPalette(BackgroundPalette(ColorPalette, 2))
-                ccid(1, 1) = GbcPalette(BackgroundPalette(ColorPalette, 3))
+                ccid(0, 0) = GbcPalette(BackgroundPalette(PaletteNumber, 0))
+                ccid(0, 1) = GbcPalette(BackgroundPalette(PaletteNumber, 1))
+                ccid(1, 0) = GbcPalette(BackgroundPalette(PaletteNumber, 2))
+                ccid(1, 1) = GbcPalette(BackgroundPalette(PaletteNumber, 3))
                 'End get color (GBC) info
 
                 If FlipY Then
@@ -527,11 +527,11 @@ Module Graphics
                     memptr = TileData + (tileptr) + (yoffset * 2)
                 End If
                 If FlipX Then
-                    MoveValue1 = MirrorBuffer(RAM(memptr + 1)(VramMode))
-                    MoveValue2 = MirrorBuffer(RAM(memptr)(VramMode))
+                    MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                    MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
                 Else
-                    MoveValue1 = RAM(memptr + 1)(VramMode)
-                    MoveValue2 = RAM(memptr)(VramMode)
+                    MoveValue1 = RAM(memptr + 1)(TileBank)
+                    MoveValue2 = RAM(memptr)(TileBank)
                 End If
 
                 If ScreenX > -1 And ScreenX < 153 Then
@@ -601,27 +601,27 @@ Module Graphics
                         tileptr = (RAM(tilemap + 2)(0) And &HFE) * 16
                     End If
                     TCol = -((RAM(tilemap + 3)(0) And &H80) > 0)
-                    VideoFlag = RAM(tilemap + 3)(0) And &H20
+                    SpriteFlipX = RAM(tilemap + 3)(0) And &H20
                     ' Bit 3 of the sprite attribute picks the tile bank, and bits 0-2 pick one of
                     ' the palettes in ObjectPalette.
-                    VramMode = (RAM(tilemap + 3)(0) And 8) \ 8
-                    ColorPalette = RAM(tilemap + 3)(0) And 7
-                    ccid(0, 0) = GbcPalette(ObjectPalette(ColorPalette, 0))
-                    ccid(0, 1) = GbcPalette(ObjectPalette(ColorPalette, 1))
-                    ccid(1, 0) = GbcPalette(ObjectPalette(ColorPalette, 2))
-                    ccid(1, 1) = GbcPalette(ObjectPalette(ColorPalette, 3))
+                    TileBank = (RAM(tilemap + 3)(0) And 8) \ 8
+                    PaletteNumber = RAM(tilemap + 3)(0) And 7
+                    ccid(0, 0) = GbcPalette(ObjectPalette(PaletteNumber, 0))
+                    ccid(0, 1) = GbcPalette(ObjectPalette(PaletteNumber, 1))
+                    ccid(1, 0) = GbcPalette(ObjectPalette(PaletteNumber, 2))
+                    ccid(1, 1) = GbcPalette(ObjectPalette(PaletteNumber, 3))
                     memptr = &H8000 + tileptr
                     If (RAM(tilemap + 3)(0) And &H40) Then
                         memptr = memptr + (SpriteY * 2) - ((curline - ScreenY) * 2)
                     Else
                         memptr = memptr + ((curline - ScreenY) * 2)
                     End If
-                    If VideoFlag Then
-                        MoveValue1 = MirrorBuffer(RAM(memptr + 1)(VramMode))
-                        MoveValue2 = MirrorBuffer(RAM(memptr)(VramMode))
+                    If SpriteFlipX Then
+                        MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                        MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
                     Else
-                        MoveValue1 = RAM(memptr + 1)(VramMode)
-                        MoveValue2 = RAM(memptr)(VramMode)
+                        MoveValue1 = RAM(memptr + 1)(TileBank)
+                        MoveValue2 = RAM(memptr)(TileBank)
                     End If
 
                     'Check transparency-based draw method
@@ -651,28 +651,28 @@ Module Graphics
                         If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                     Else
                         'Check transparency
-                        If ScreenX < 153 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 7) = TileClasses((ScreenX + 7) \ 8) Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX < 153 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 7) = TileColor0((ScreenX + 7) \ 8) Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 6) = TileClasses((ScreenX + 6) \ 8) Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -7 And ScreenX < 154 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 6) = TileColor0((ScreenX + 6) \ 8) Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 5) = TileClasses((ScreenX + 5) \ 8) Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -6 And ScreenX < 155 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 5) = TileColor0((ScreenX + 5) \ 8) Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 4) = TileClasses((ScreenX + 4) \ 8) Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -5 And ScreenX < 156 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 4) = TileColor0((ScreenX + 4) \ 8) Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 3) = TileClasses((ScreenX + 3) \ 8) Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -4 And ScreenX < 157 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 3) = TileColor0((ScreenX + 3) \ 8) Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 2) = TileClasses((ScreenX + 2) \ 8) Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -3 And ScreenX < 158 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 2) = TileColor0((ScreenX + 2) \ 8) Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 1) = TileClasses((ScreenX + 1) \ 8) Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -2 And ScreenX < 159 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 1) = TileColor0((ScreenX + 1) \ 8) Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                         MoveValue1 = MoveValue1 \ 2
                         MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX) = TileClasses(ScreenX \ 8) Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX) = TileColor0(ScreenX \ 8) Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                     End If
 
                 End If

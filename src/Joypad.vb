@@ -27,31 +27,31 @@ Module Joypad
         Select Case key
             Case SpeedKeyD
                 ' Fast Enable: no frame limit, and while set in the menu a skip of nine frames in
-                ' ten and no sound. OsdFrameSkip keeps the frame skip to restore, so it is 0 only
+                ' ten and no sound. SavedFrameSkip keeps the frame skip to restore, so it is 0 only
                 ' while fast mode is off.
-                If OsdFrameSkip <> 0 Then Exit Sub
+                If SavedFrameSkip <> 0 Then Exit Sub
                 ofmode = fmode
-                OsdFrameSkip = fskip
-                SoundTest = TestMode
-                LowFramePending = False
+                SavedFrameSkip = fskip
+                SavedSound = EmulateSound
+                LimitFps = False
                 If StopSkip Then
                     fmode = 0
                     fskip = 10
                 End If
-                If StopSound And TestMode Then
-                    TestMode = False
+                If StopSound And EmulateSound Then
+                    EmulateSound = False
                     stop1()
                     stop2()
                     stop3()
                 End If
             Case SpeedKeyU
                 ' Fast Disable puts back the settings that Fast Enable changed.
-                If OsdFrameSkip = 0 Then Exit Sub
+                If SavedFrameSkip = 0 Then Exit Sub
                 fmode = ofmode
-                fskip = OsdFrameSkip
-                TestMode = SoundTest
-                LowFramePending = frmmain.Instance.LimitFpsItem.Checked
-                OsdFrameSkip = 0
+                fskip = SavedFrameSkip
+                EmulateSound = SavedSound
+                LimitFps = frmmain.Instance.LimitFpsItem.Checked
+                SavedFrameSkip = 0
             Case Else
                 joyval1 = joyval1 Or Direction(key)
                 joyval2 = joyval2 Or Button(key)

@@ -173,8 +173,8 @@ Module Memory
                 setGBPal(value, address - &HFF47)
             Case &HFF4D
                 ' Bit 0 asks for the speed switch that the next STOP makes.
-                SampleCount = value And 1
-                RAM(address)(0) = (RAM(address)(0) And &H80) Or SampleCount
+                SpeedSwitch = value And 1
+                RAM(address)(0) = (RAM(address)(0) And &H80) Or SpeedSwitch
             Case &HFF4F
                 vRamB = value And 1
                 RAM(address)(0) = value

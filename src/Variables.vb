@@ -1,5 +1,5 @@
 Module Variables
-Public TestMode As Boolean
+Public EmulateSound As Boolean
 Public Dialog As New BasicBoy.clsDialog
 
 Public Accumulator As Integer
@@ -37,25 +37,25 @@ Public TvMode As Integer, JoypadPort2 As Integer, JoypadPort1 As Integer, tval A
 ''' </summary>
 Public CpuCycleTable(255) As Integer
 
-Public ZeroMode As Integer, MemoryMode As Integer, CartMode As Integer
+Public ZeroMode As Integer, MemoryMode As Integer, CoreMode As Integer
 Public UseTurbo As Boolean
 Public GameBoyMode As Integer
 Public message As NativeMessage
 
 Public TurboGbc As Boolean
 Public bCpuRun As Boolean
-Public SampleCount As Integer
+Public SpeedSwitch As Integer
 Public DrawCount As Integer
 Public ClockCycles As Integer
 Public ColumnMode0 As Integer
 Public ColumnMode3 As Integer
-Public ColorDrawRate As Integer
+Public DividerCycles As Integer
 Public cpuS As Integer
-Public LowFramePending As Boolean
+Public LimitFps As Boolean
 Public hline As Integer
 Public StatusByte As Integer
 
-Public ClockMhz As Integer
+Public FrameCount As Integer
 
 Public BitmapHeader As String = "BM6" & Chr(&HE) & Chr(1) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(&H36) & Chr(0) & Chr(0) & Chr(0) & Chr(40) & Chr(0) & Chr(0) & Chr(0) & Chr(160) & Chr(0) & Chr(0) & Chr(0) & Chr(&H70) & Chr(255) & Chr(255) & Chr(255) & Chr(1) & Chr(0) & Chr(16) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(180) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0)
 ''' <summary>
@@ -89,8 +89,8 @@ Public destH As Integer, destW As Integer, desthimg As Integer, desthdc As IntPt
 Public vram(0 To 143, 0 To 159) As Short
 Public MirrorBuffer(0 To 255) As Byte
 Public MoveValue1 As Byte, MoveValue2 As Byte
-Public VideoFlag As Boolean
-Public ColorId2 As Integer, tiletmp As Integer, SpriteOriginX As Integer, SpriteOriginY As Integer, TileX As Integer, XRatio As Integer
+Public SpriteFlipX As Boolean
+Public BackgroundColor0 As Integer, tiletmp As Integer, SpriteOriginX As Integer, SpriteOriginY As Integer, TileX As Integer, XRatio As Integer
 Public DrawHeight As Integer, tobj As Integer, TargetDc As Integer, DrawWidth As Integer
 Public YRatio As Integer
 Public fskip As Integer
@@ -100,7 +100,7 @@ Public fmode As Integer
 ''' </summary>
 Public ObjectPalette(0 To 7, 0 To 3) As Short
 Public BackgroundPalette(0 To 7, 0 To 3) As Short
-Public Timer2 As Integer, VramMode As Integer, ColorPalette As Integer, Timer1 As Integer
+Public Timer2 As Integer, TileBank As Integer, PaletteNumber As Integer, Timer1 As Integer
 Public ccid(128, 128) As Integer
 Public bgat As Byte
 ''' <summary>
@@ -111,7 +111,7 @@ Public BackgroundVisible As Boolean, WindowVisible As Boolean, ObjectVisible As 
 Public FlipY As Integer
 Public FlipX As Integer
 Public lastline As Integer, curline As Integer
-Public TileClasses(0 To 19) As Short
+Public TileColor0(0 To 19) As Short
 Public curStart As Double, curFreq As Double, CurEnd As Double
 Public dblResult As Double
 Public SkipFrame As Boolean
@@ -152,8 +152,8 @@ Public AudioBuffer1(0 To 31) As Byte, AudioBuffer2(0 To 31) As Byte, AudioBuffer
 Public PadUp As Integer, PadDown As Integer, PadLeft As Integer, PadRight As Integer, ButtonA As Integer, ButtonB As Integer
 Public StartKey2 As Integer, StartKey1 As Integer, StartKey3 As Integer
 Public SelectKey1 As Integer, SelectKey2 As Integer, SpeedKeyD As Integer, SpeedKeyU As Integer
-Public ofmode As Integer, SoundTest As Integer
-Public OsdFrameSkip As Integer
+Public ofmode As Integer, SavedSound As Integer
+Public SavedFrameSkip As Integer
 Public StopSound As Boolean
 Public StopSkip As Boolean
 

@@ -72,8 +72,8 @@ Module Z80Cpu
         curFreq = curFreq / 1000
         ' -1 means no line has reached its horizontal blank yet.
         hline = -1
-        ' With SampleCount 0, the next STOP waits for input instead of toggling cpuS.
-        SampleCount = 0
+        ' With SpeedSwitch 0, the next STOP waits for input instead of toggling cpuS.
+        SpeedSwitch = 0
         InterruptMasterEnable = True
         ' The accumulator is the only register whose start value depends on GameBoyMode: 1 when it
         ' is 0 and &H11 otherwise. Cartridge code that reads A at entry can tell the two modes
@@ -93,7 +93,7 @@ Module Z80Cpu
         ' Execution starts at &H100. 65534 is &HFFFE.
         ProgramCounter = &H100
         StackPointer = 65534
-        ColorDrawRate = 255
+        DividerCycles = 255
         ColumnMode0 = 251
         ColumnMode3 = 79
         ClockCycles = 455
@@ -201,11 +201,11 @@ Module Z80Cpu
     Sub RunCpu2()
         ' Records the counter tick at which this frame's timing starts. The same is done again
         ' right after each DrawScreen.
-        If LowFramePending Then QueryPerformanceCounter(curStart)
+        If LimitFps Then QueryPerformanceCounter(curStart)
         ' -1 is outside the 0 to &HFFFF address range, so the breakpoint check in RunCycles2 stays
         ' off until brkAddr is set.
         brkAddr = -1
-        ColorDrawRate = 255
+        DividerCycles = 255
         ClockCycles = 455
         ' Column thresholds within a 456-clock line. With ClockCycles 455, mode 3 starts once
         ' Clcount passes 79 (clock 80 of the line) and mode 0 once it passes 251 (clock 252). The
@@ -217,9 +217,9 @@ Module Z80Cpu
 
             If LinkState <> 0 Then Check_link()
 
-            ' CartMode 1 selects the Select Case decoder; any other value selects the bit-tree
+            ' CoreMode 1 selects the Select Case decoder; any other value selects the bit-tree
             ' decoder.
-            If CartMode = 1 Then RunCycles1() Else RunCycles2()
+            If CoreMode = 1 Then RunCycles1() Else RunCycles2()
             ' Interrupts are checked after the instruction and before the display update. A
             ' request raised by the display code in this pass is therefore taken only after the
             ' next instruction.
@@ -284,7 +284,7 @@ Module Z80Cpu
                     ' from this point.
                     If RAM(&HFF44)(0) = 145 AndAlso (RAM(&HFF40)(0) And &H80) <> 0 Then
                         DrawScreen()
-                        If LowFramePending Then QueryPerformanceCounter(curStart)
+                        If LimitFps Then QueryPerformanceCounter(curStart)
                     End If
                     ' Bit 2 of &HFF41 shows whether &HFF44 equals &HFF45, and it is updated only
                     ' when the line changes. Bit 6 of &HFF41 turns a match into a bit 1 request in
@@ -330,21 +330,21 @@ Module Z80Cpu
                 End If
             End If
             ' &HFF04 steps once every 456 clocks, whatever cpuS is, and wraps from 255 to 0.
-            If Clcount > ColorDrawRate Then
-                ColorDrawRate += 456
+            If Clcount > DividerCycles Then
+                DividerCycles += 456
                 RAM(&HFF04)(0) = (RAM(&HFF04)(0) + 1) And &HFF
             End If
             ' A frame ends after 70224 clocks, which is 456 clocks times 154 lines. Clcount,
-            ' ColorDrawRate and ClockCycles are pulled back by the same amount, so comparisons
+            ' DividerCycles and ClockCycles are pulled back by the same amount, so comparisons
             ' between them keep their meaning. ColumnMode0 and ColumnMode3 are rebuilt from the
             ' new ClockCycles instead of being reduced. This also discards thresholds that stopped
             ' advancing while the line counter was at 144 or above. Example: at Clcount 70230 with
             ' ClockCycles 70223, the values become 6 and -1, and ColumnMode0 becomes -205.
             If Clcount > 70223 Then
-                ' ClockMhz counts frames. Cheats are reapplied once per frame.
-                ClockMhz += 1
+                ' Cheats are reapplied once per frame.
+                FrameCount += 1
                 frmCheat.DefInstance.ChkCheats()
-                Clcount -= 70224 : ColorDrawRate -= 70224 : ClockCycles -= 70224
+                Clcount -= 70224 : DividerCycles -= 70224 : ClockCycles -= 70224
 
                 ColumnMode0 = ClockCycles - 204 - (204 * cpuS)
                 ColumnMode3 = ClockCycles - 376 - (376 * cpuS)
@@ -716,7 +716,7 @@ Module Z80Cpu
         ' UseTurbo runs the timer a second time with the same clocks, so it counts twice as fast
         ' per instruction.
         If UseTurbo Then utimer(CpuCycleTable(memval))
-        If TestMode Then
+        If EmulateSound Then
             ' When cpuS is 1, sound advances by half the clocks. Every table entry is a multiple
             ' of 4, so the halving is exact: 12 becomes 6.
             If cpuS = 0 Then updatesnd(CpuCycleTable(memval)) Else updatesnd(CpuCycleTable(memval) / 2)
@@ -797,17 +797,17 @@ Module Z80Cpu
                 RotateRightCircularAccumulator()
 
             Case &H10 'STOP
-                ' STOP has two roles. With SampleCount 0 it waits: ProgramCounter goes back one
+                ' STOP has two roles. With SpeedSwitch 0 it waits: ProgramCounter goes back one
                 ' byte while joyval1 and joyval2 are both 0, and forward one byte once either is
-                ' nonzero. With any other SampleCount it toggles cpuS between 0 and 1 and mirrors
-                ' it into bit 7 of &HFF4D as 0 or &H80. It then clears SampleCount so the next
+                ' nonzero. With any other SpeedSwitch it toggles cpuS between 0 and 1 and mirrors
+                ' it into bit 7 of &HFF4D as 0 or &H80. It then clears SpeedSwitch so the next
                 ' STOP waits again.
-                If SampleCount = 0 Then
+                If SpeedSwitch = 0 Then
                     If joyval1 = 0 And joyval2 = 0 Then ProgramCounter -= 1 Else ProgramCounter += 1
                 Else
                     If cpuS = 0 Then cpuS = 1 Else cpuS = 0
                     RAM(&HFF4D)(0) = cpuS * &H80
-                    SampleCount = 0
+                    SpeedSwitch = 0
                 End If
 
             Case &H11 'LD DE,nn
@@ -1738,11 +1738,11 @@ Module Z80Cpu
         Clcount += CpuCycleTable(memval)
         utimer(CpuCycleTable(memval))
         If UseTurbo Then utimer(CpuCycleTable(memval))
-        If TestMode Then
+        If EmulateSound Then
             If cpuS = 0 Then updatesnd(CpuCycleTable(memval)) Else updatesnd(CpuCycleTable(memval) / 2)
         End If
 
-        ' Keep these four checks identical to the ones in RunCycles1. CartMode alone decides which
+        ' Keep these four checks identical to the ones in RunCycles1. CoreMode alone decides which
         ' decoder runs.
         If ime_stat = 3 Then
             InterruptMasterEnable = True : ime_stat = 0
@@ -2914,14 +2914,14 @@ Module Z80Cpu
                                         RegD = pb()
                                     Else
                                         'STOP
-                                        If SampleCount = 0 Then
+                                        If SpeedSwitch = 0 Then
                                             ' Same STOP handling as RunCycles1; keep the two in
                                             ' step.
                                             If joyval1 = 0 And joyval2 = 0 Then ProgramCounter -= 1 Else ProgramCounter += 1
                                         Else
                                             If cpuS = 0 Then cpuS = 1 Else cpuS = 0
                                             RAM(&HFF4D)(0) = cpuS * &H80
-                                            SampleCount = 0
+                                            SpeedSwitch = 0
                                         End If
                                     End If
                                 End If

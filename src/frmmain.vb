@@ -88,8 +88,8 @@ Public Class frmmain
 
     Private Sub EmulateSoundItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EmulateSoundItem.Click
         EmulateSoundItem.Checked = Not EmulateSoundItem.Checked
-        TestMode = EmulateSoundItem.Checked
-        If Not TestMode And DSound IsNot Nothing Then
+        EmulateSound = EmulateSoundItem.Checked
+        If Not EmulateSound And DSound IsNot Nothing Then
             stop1()
             stop2()
             stop3()
@@ -98,7 +98,7 @@ Public Class frmmain
 
     Private Sub LimitFpsItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LimitFpsItem.Click
         LimitFpsItem.Checked = Not LimitFpsItem.Checked
-        LowFramePending = LimitFpsItem.Checked
+        LimitFps = LimitFpsItem.Checked
     End Sub
 
     Private Sub FrameSkipItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoSkipItem.Click, Skip120Item.Click, Skip125Item.Click, Skip13Item.Click, Skip15Item.Click, Skip2xItem.Click, Skip3xItem.Click, Skip4xItem.Click, Skip5xItem.Click, Skip10xItem.Click
@@ -128,7 +128,7 @@ Public Class frmmain
     Private Sub CoreModeItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CoreMode1Item.Click, CoreMode2Item.Click
         Dim Item As MenuItem = sender
         ' Mode 1 runs RunCycles1, Mode 2 RunCycles2.
-        CartMode = Item.Index + 1
+        CoreMode = Item.Index + 1
         CheckOnly(Item)
     End Sub
 

@@ -78,9 +78,9 @@ Module Harness
 
     ' The emulation loop handles the windows' messages once a frame; a timer there stops it.
     Private Sub RunFor(ByVal Frames As Integer, ByVal Start As Action)
-        Dim Last As Integer = ClockMhz + Frames
+        Dim Last As Integer = FrameCount + Frames
         Using Stopper As New Windows.Forms.Timer With {.Interval = 1}
-            AddHandler Stopper.Tick, Sub() If ClockMhz >= Last Then bCpuRun = False
+            AddHandler Stopper.Tick, Sub() If FrameCount >= Last Then bCpuRun = False
             Stopper.Start()
             Start()
         End Using

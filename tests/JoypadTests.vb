@@ -91,16 +91,16 @@ Public Class JoypadTests
                  Main.FastSoundOffItem.PerformClick()
                  Try
                      KeyDown(CByte(SpeedKeyD))
-                     Assert.False(LowFramePending)
-                     Assert.False(TestMode)
+                     Assert.False(LimitFps)
+                     Assert.False(EmulateSound)
                      Assert.Equal(0, fmode)
                      Assert.Equal(10, fskip)
                      ' A second Fast Enable keeps the settings to restore.
                      KeyDown(CByte(SpeedKeyD))
 
                      KeyDown(CByte(SpeedKeyU))
-                     Assert.True(LowFramePending)
-                     Assert.True(TestMode)
+                     Assert.True(LimitFps)
+                     Assert.True(EmulateSound)
                      Assert.Equal(0, fmode)
                      Assert.Equal(3, fskip)
                  Finally

@@ -87,7 +87,7 @@ Public Class MainWindowTests
                  For Mode As Integer = 0 To 1
                      CType(Main.CoreMenu.MenuItems(Mode), MenuItem).PerformClick()
                      Play(Rom(Code))
-                     Assert.Equal(Mode + 1, CartMode)
+                     Assert.Equal(Mode + 1, CoreMode)
                      Results(Mode) = New Integer(8) {}
                      For i As Integer = 0 To 8
                          Results(Mode)(i) = RAM(&HC000 + i)(0)

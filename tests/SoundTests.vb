@@ -42,7 +42,7 @@ Public Class SoundTests
                       Assert.Equal(New Byte() {248, 248, 248, 8, 8, 8, 8, 248}, Samples(channel1, 8))
                       ' Emulate Sound off silences it.
                       frmmain.Instance.EmulateSoundItem.PerformClick()
-                      Assert.False(TestMode)
+                      Assert.False(EmulateSound)
                       Assert.Equal(New Byte(7) {}, Samples(channel1, 8))
                       frmmain.Instance.EmulateSoundItem.PerformClick()
 
