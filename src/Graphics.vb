@@ -90,8 +90,8 @@ Module Graphics
             ' y + curline) And 7.
             xoffset = RAM(65347)(0)
             yoffset = RAM(65346)(0) + curline
-            SpriteOriginX = xoffset \ 8
-            SpriteOriginY = yoffset \ 8
+            MapColumn = xoffset \ 8
+            MapRow = yoffset \ 8
             yoffset = yoffset And 7
             ' Starting ScreenX at minus the fine scroll draws the first tile partly off the left
             ' edge. A scroll of 13 gives tile column 1 and a start of -5.
@@ -99,7 +99,7 @@ Module Graphics
 
             ScreenX = xoffset
             Do While ScreenX <= 159
-                tiletmp = tilemap + (SpriteOriginY * 32) + SpriteOriginX
+                tiletmp = tilemap + (MapRow * 32) + MapColumn
                 ' yoffset can reach 255 + 143 = 398, which is row 49. One subtraction of 1024
                 ' wraps that back to row 17, the same as (398 Mod 256) \ 8. The largest offset, 49
                 ' * 32 + 31 = 1599, never needs two.
@@ -112,65 +112,65 @@ Module Graphics
                         Else tileptr = (RAM(tiletmp)(0) Xor &H80) * 16
                 ' Wraps the column at 32 so a scrolled line continues from column 0 of the same
                 ' map row.
-                SpriteOriginX = (SpriteOriginX + 1) Mod 32
+                MapColumn = (MapColumn + 1) Mod 32
                 memptr = TileData + (tileptr) + (yoffset And 7) * 2
-                MoveValue1 = RAM(memptr + 1)(0)
-                MoveValue2 = RAM(memptr)(0)
+                HighPlane = RAM(memptr + 1)(0)
+                LowPlane = RAM(memptr)(0)
 
                 ' A tile starting at 0 to 152 fits whole, since 152 + 7 = 159. Any other tile gets
                 ' a bounds check per pixel.
                 If ScreenX > -1 And ScreenX < 153 Then
                     ' Bit 0 of each byte is the rightmost pixel, so pixels are filled from ScreenX
-                    ' + 7 back to ScreenX while both bytes shift right. MoveValue1, the byte at
+                    ' + 7 back to ScreenX while both bytes shift right. HighPlane, the byte at
                     ' memptr + 1, is the first colour-table index.
-                    vram(curline, ScreenX + 7) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 6) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 5) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 4) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 3) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 2) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 1) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    vram(curline, ScreenX + 7) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 6) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 5) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 4) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 3) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 2) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 1) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX) = colid2(0, HighPlane And 1, LowPlane And 1)
                 Else
                     ' ScreenX is never below -7 here, since the background starts at minus the
                     ' fine scroll and the window at its position less 7. So ScreenX + 7 needs only
                     ' the upper check.
-                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -1 Then vram(curline, ScreenX) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -1 Then vram(curline, ScreenX) = colid2(0, HighPlane And 1, LowPlane And 1)
                 End If
                 ScreenX += 8
             Loop
@@ -198,56 +198,56 @@ Module Graphics
                 If TileData = &H8000 Then tileptr = RAM(tilemap)(0) * 16 _
                 Else tileptr = ((RAM(tilemap)(0) Xor &H80) * 16)
                 memptr = TileData + (tileptr) + ((yoffset And 7) * 2)
-                MoveValue1 = RAM(memptr + 1)(0)
-                MoveValue2 = RAM(memptr)(0)
+                HighPlane = RAM(memptr + 1)(0)
+                LowPlane = RAM(memptr)(0)
 
                 If ScreenX > -1 And ScreenX < 153 Then
-                    vram(curline, ScreenX + 7) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 6) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 5) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 4) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 3) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 2) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 1) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    vram(curline, ScreenX + 7) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 6) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 5) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 4) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 3) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 2) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 1) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX) = colid2(0, HighPlane And 1, LowPlane And 1)
                     tilemap += 1
                 Else
-                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -1 Then vram(curline, ScreenX) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -1 Then vram(curline, ScreenX) = colid2(0, HighPlane And 1, LowPlane And 1)
                     tilemap += 1
                 End If
                 ScreenX += 8
@@ -257,9 +257,9 @@ Module Graphics
         'Sprite stuff
         If (RAM(65344)(0) And 2 And CInt(ObjectVisible)) Then
             ' CInt(True) is -1 with all bits set, so the test above keeps bit 2 of RAM(65344) only
-            ' when ObjectVisible. Bit 4 then selects 16-line sprites, and SpriteY is the last row
-            ' inside a sprite, 7 or 15.
-            If (RAM(65344)(0) And 4) = 0 Then SpriteY = 7 Else SpriteY = 15
+            ' when ObjectVisible. Bit 4 then selects 16-line sprites, and SpriteLastRow is the last
+            ' row inside a sprite, 7 or 15.
+            If (RAM(65344)(0) And 4) = 0 Then SpriteLastRow = 7 Else SpriteLastRow = 15
 
             ' Entries are 4 bytes each from &HFE00, and 65180 is &HFE00 + 39 * 4, the 40th.
             ' Walking down to the first lets lower-numbered entries paint last, so they end up on
@@ -269,10 +269,10 @@ Module Graphics
                 ScreenY = RAM(tilemap)(0) - 16
                 ScreenX = RAM(tilemap + 1)(0) - 8
                 ' Sprite bytes hold Y plus 16 and X plus 8. A sprite is on this line when curline
-                ' lies in ScreenY to ScreenY + SpriteY and at least one of its columns lands in 0
-                ' to 159.
-                If ScreenY <= curline And (ScreenY + SpriteY) >= curline And ScreenX > -8 And ScreenX < 160 Then
-                    If SpriteY = 7 Then
+                ' lies in ScreenY to ScreenY + SpriteLastRow and at least one of its columns lands in
+                ' 0 to 159.
+                If ScreenY <= curline And (ScreenY + SpriteLastRow) >= curline And ScreenX > -8 And ScreenX < 160 Then
+                    If SpriteLastRow = 7 Then
                         tileptr = Memory.readM(tilemap + 2) * 16
                     Else
                         ' In 16-line mode bit 0 of the tile number is dropped so the pair starts
@@ -290,74 +290,74 @@ Module Graphics
                     SpriteFlipX = RAM(tilemap + 3)(0) And &H20
                     memptr = &H8000 + tileptr
                     If (RAM(tilemap + 3)(0) And &H40) Then
-                        memptr = memptr + (SpriteY * 2) - ((curline - ScreenY) * 2)
+                        memptr = memptr + (SpriteLastRow * 2) - ((curline - ScreenY) * 2)
                     Else
                         memptr = memptr + ((curline - ScreenY) * 2)
                     End If
                     ' MirrorBuffer reverses both bytes for a sideways flip, while pixels are still
                     ' written from ScreenX + 7 downward.
                     If SpriteFlipX Then
-                        MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
-                        MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
+                        HighPlane = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                        LowPlane = MirrorBuffer(RAM(memptr)(TileBank))
                     Else
-                        MoveValue1 = RAM(memptr + 1)(TileBank)
-                        MoveValue2 = RAM(memptr)(TileBank)
+                        HighPlane = RAM(memptr + 1)(TileBank)
+                        LowPlane = RAM(memptr)(TileBank)
                     End If
 
                     ' colidx is only tested for zero, and a zero pixel is transparent and leaves
                     ' what is already drawn.
                     If TCol = 0 Then
                         'Don't check transparency
-                        If ScreenX < 153 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 7) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 6) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 5) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 4) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 3) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 2) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 1) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX < 153 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 7) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -7 And ScreenX < 154 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 6) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -6 And ScreenX < 155 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 5) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -5 And ScreenX < 156 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 4) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -4 And ScreenX < 157 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 3) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -3 And ScreenX < 158 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 2) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -2 And ScreenX < 159 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 1) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -1 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX) = colid2(spat, HighPlane And 1, LowPlane And 1)
                     Else
                         'Check transparency
                         BackgroundColor0 = colid2(0, 0, 0)
                         ' Behind-background pixels are decided by the colour already in vram, so
                         ' any background index drawn in the same shade as index 0 also lets the
                         ' sprite show.
-                        If ScreenX < 153 Then If vram(curline, ScreenX + 7) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 7) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If vram(curline, ScreenX + 6) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 6) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If vram(curline, ScreenX + 5) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 5) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If vram(curline, ScreenX + 4) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 4) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If vram(curline, ScreenX + 3) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 3) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If vram(curline, ScreenX + 2) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 2) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If vram(curline, ScreenX + 1) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 1) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -1 Then If vram(curline, ScreenX) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX < 153 Then If vram(curline, ScreenX + 7) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 7) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -7 And ScreenX < 154 Then If vram(curline, ScreenX + 6) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 6) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -6 And ScreenX < 155 Then If vram(curline, ScreenX + 5) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 5) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -5 And ScreenX < 156 Then If vram(curline, ScreenX + 4) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 4) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -4 And ScreenX < 157 Then If vram(curline, ScreenX + 3) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 3) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -3 And ScreenX < 158 Then If vram(curline, ScreenX + 2) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 2) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -2 And ScreenX < 159 Then If vram(curline, ScreenX + 1) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 1) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -1 Then If vram(curline, ScreenX) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX) = colid2(spat, HighPlane And 1, LowPlane And 1)
                     End If
 
                 End If
@@ -393,14 +393,14 @@ Module Graphics
             tileend = tilemap + 1023
             xoffset = RAM(65347)(0)
             yoffset = RAM(65346)(0) + curline
-            SpriteOriginX = xoffset \ 8
-            SpriteOriginY = yoffset \ 8
+            MapColumn = xoffset \ 8
+            MapRow = yoffset \ 8
             yoffset = yoffset And 7
             xoffset = -(xoffset And 7)
 
             ScreenX = xoffset
             Do While ScreenX <= 159
-                tiletmp = tilemap + (SpriteOriginY * 32) + SpriteOriginX
+                tiletmp = tilemap + (MapRow * 32) + MapColumn
                 If tiletmp > tileend Then tiletmp -= 1024
 
                 If TileData = &H8000 Then tileptr = RAM(tiletmp)(0) * 16 _
@@ -434,61 +434,61 @@ Module Graphics
                     memptr = TileData + (tileptr) + ((yoffset And 7) * 2)
                 End If
                 If FlipX Then
-                    MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
-                    MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
+                    HighPlane = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                    LowPlane = MirrorBuffer(RAM(memptr)(TileBank))
                 Else
-                    MoveValue1 = RAM(memptr + 1)(TileBank)
-                    MoveValue2 = RAM(memptr)(TileBank)
+                    HighPlane = RAM(memptr + 1)(TileBank)
+                    LowPlane = RAM(memptr)(TileBank)
                 End If
 
-                SpriteOriginX = (SpriteOriginX + 1) Mod 32
+                MapColumn = (MapColumn + 1) Mod 32
 
                 If ScreenX > -1 And ScreenX < 153 Then
-                    vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
                 Else
-                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -1 Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -1 Then vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
                 End If
                 ScreenX += 8
             Loop
@@ -527,59 +527,59 @@ Module Graphics
                     memptr = TileData + (tileptr) + (yoffset * 2)
                 End If
                 If FlipX Then
-                    MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
-                    MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
+                    HighPlane = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                    LowPlane = MirrorBuffer(RAM(memptr)(TileBank))
                 Else
-                    MoveValue1 = RAM(memptr + 1)(TileBank)
-                    MoveValue2 = RAM(memptr)(TileBank)
+                    HighPlane = RAM(memptr + 1)(TileBank)
+                    LowPlane = RAM(memptr)(TileBank)
                 End If
 
                 If ScreenX > -1 And ScreenX < 153 Then
-                    vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
                 Else
-                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                    MoveValue1 = MoveValue1 \ 2
-                    MoveValue2 = MoveValue2 \ 2
-                    If ScreenX > -1 Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
+                    HighPlane = HighPlane \ 2
+                    LowPlane = LowPlane \ 2
+                    If ScreenX > -1 Then vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
                 End If
                 tilemap += 1
                 ScreenX += 8
@@ -588,14 +588,14 @@ Module Graphics
 
         'Sprite stuff
         If (RAM(65344)(0) And 2 And CInt(ObjectVisible)) Then
-            If (RAM(65344)(0) And 4) = 0 Then SpriteY = 7 Else SpriteY = 15
+            If (RAM(65344)(0) And 4) = 0 Then SpriteLastRow = 7 Else SpriteLastRow = 15
 
             tilemap = 65180
             Do
                 ScreenY = RAM(tilemap)(0) - 16
                 ScreenX = RAM(tilemap + 1)(0) - 8
-                If ScreenY <= curline And (ScreenY + SpriteY) >= curline And ScreenX > -8 And ScreenX < 160 Then
-                    If SpriteY = 7 Then
+                If ScreenY <= curline And (ScreenY + SpriteLastRow) >= curline And ScreenX > -8 And ScreenX < 160 Then
+                    If SpriteLastRow = 7 Then
                         tileptr = Memory.readM(tilemap + 2) * 16
                     Else
                         tileptr = (RAM(tilemap + 2)(0) And &HFE) * 16
@@ -612,67 +612,67 @@ Module Graphics
                     ccid(1, 1) = GbcPalette(ObjectPalette(PaletteNumber, 3))
                     memptr = &H8000 + tileptr
                     If (RAM(tilemap + 3)(0) And &H40) Then
-                        memptr = memptr + (SpriteY * 2) - ((curline - ScreenY) * 2)
+                        memptr = memptr + (SpriteLastRow * 2) - ((curline - ScreenY) * 2)
                     Else
                         memptr = memptr + ((curline - ScreenY) * 2)
                     End If
                     If SpriteFlipX Then
-                        MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
-                        MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
+                        HighPlane = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                        LowPlane = MirrorBuffer(RAM(memptr)(TileBank))
                     Else
-                        MoveValue1 = RAM(memptr + 1)(TileBank)
-                        MoveValue2 = RAM(memptr)(TileBank)
+                        HighPlane = RAM(memptr + 1)(TileBank)
+                        LowPlane = RAM(memptr)(TileBank)
                     End If
 
                     'Check transparency-based draw method
                     If TCol = 0 Then
                         'Don't check transparency
-                        If ScreenX < 153 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX < 153 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -7 And ScreenX < 154 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -6 And ScreenX < 155 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -5 And ScreenX < 156 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -4 And ScreenX < 157 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -3 And ScreenX < 158 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -2 And ScreenX < 159 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -1 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
                     Else
                         'Check transparency
-                        If ScreenX < 153 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 7) = TileColor0((ScreenX + 7) \ 8) Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 6) = TileColor0((ScreenX + 6) \ 8) Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 5) = TileColor0((ScreenX + 5) \ 8) Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 4) = TileColor0((ScreenX + 4) \ 8) Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 3) = TileColor0((ScreenX + 3) \ 8) Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 2) = TileColor0((ScreenX + 2) \ 8) Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 1) = TileColor0((ScreenX + 1) \ 8) Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
-                        MoveValue1 = MoveValue1 \ 2
-                        MoveValue2 = MoveValue2 \ 2
-                        If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX) = TileColor0(ScreenX \ 8) Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        If ScreenX < 153 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 7) = TileColor0((ScreenX + 7) \ 8) Then vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -7 And ScreenX < 154 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 6) = TileColor0((ScreenX + 6) \ 8) Then vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -6 And ScreenX < 155 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 5) = TileColor0((ScreenX + 5) \ 8) Then vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -5 And ScreenX < 156 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 4) = TileColor0((ScreenX + 4) \ 8) Then vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -4 And ScreenX < 157 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 3) = TileColor0((ScreenX + 3) \ 8) Then vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -3 And ScreenX < 158 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 2) = TileColor0((ScreenX + 2) \ 8) Then vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -2 And ScreenX < 159 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 1) = TileColor0((ScreenX + 1) \ 8) Then vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
+                        HighPlane = HighPlane \ 2
+                        LowPlane = LowPlane \ 2
+                        If ScreenX > -1 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX) = TileColor0(ScreenX \ 8) Then vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
                     End If
 
                 End If

@@ -76,7 +76,7 @@ Public TCol As Integer
 Public tileloc As Integer, ScreenY As Integer, Index2 As Integer, Index As Integer, ScreenX As Integer
 Public tilemap As Integer, tileptr As Integer, TileData As Integer
 Public xoffset As Integer, yoffset As Integer
-Public tileend As Integer, HByte As Integer, LByte As Integer, SpriteY As Integer, DeltaX As Integer, DeltaY As Integer
+Public tileend As Integer, HByte As Integer, LByte As Integer, SpriteLastRow As Integer, DeltaX As Integer, DeltaY As Integer
 Public spat As Integer
 Public lolm As Integer, RenderX As Integer, memptr As Integer
 Public TempA As Integer, TempB As Integer, TempC As Integer, RenderY As Integer, BackgroundMap As Integer
@@ -88,9 +88,9 @@ Public destH As Integer, destW As Integer, desthimg As Integer, desthdc As IntPt
 ''' </summary>
 Public vram(0 To 143, 0 To 159) As Short
 Public MirrorBuffer(0 To 255) As Byte
-Public MoveValue1 As Byte, MoveValue2 As Byte
+Public HighPlane As Byte, LowPlane As Byte
 Public SpriteFlipX As Boolean
-Public BackgroundColor0 As Integer, tiletmp As Integer, SpriteOriginX As Integer, SpriteOriginY As Integer, TileX As Integer, XRatio As Integer
+Public BackgroundColor0 As Integer, tiletmp As Integer, MapColumn As Integer, MapRow As Integer, TileX As Integer, XRatio As Integer
 Public DrawHeight As Integer, tobj As Integer, TargetDc As Integer, DrawWidth As Integer
 Public YRatio As Integer
 Public fskip As Integer
