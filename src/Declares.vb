@@ -558,7 +558,7 @@ Friend Module Declares
         Dim GbcFlag As Byte
         <VBFixedArray(1)> Dim lcode() As Byte
         Dim SgbFlag As Byte
-        Dim Cad_Type As Byte
+        Dim CartType As Byte
         Dim romsize As Byte
         Dim ramsize As Byte
         Dim DestCode As Byte

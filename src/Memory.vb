@@ -42,7 +42,7 @@ Module Memory
         rominfo.lcode(0) = Rom(&H144)
         rominfo.lcode(1) = Rom(&H145)
         rominfo.SgbFlag = Rom(&H146)
-        rominfo.Cad_Type = Rom(&H147)
+        rominfo.CartType = Rom(&H147)
         rominfo.romsize = Rom(&H148)
         rominfo.ramsize = Rom(&H149)
         rominfo.DestCode = Rom(&H14A)
@@ -243,7 +243,7 @@ Module Memory
     ''' Writes to the ROM area switch the banks of the cartridge's memory bank controller.
     ''' </summary>
     Private Sub SwitchBank(ByVal address As Integer, ByVal value As Integer)
-        Select Case rominfo.Cad_Type
+        Select Case rominfo.CartType
             Case &H1 To &H3 'MBC1
                 Select Case address
                     Case &H2000 To &H3FFF

@@ -41,7 +41,7 @@ Friend Class RomInfoForm
 	Private Shared m_InitializingDefInstance As Boolean
 #End Region 
 	Private Sub RomInfoForm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        Cart.Text = CartTitles(rominfo.Cad_Type)
+        Cart.Text = CartTitles(rominfo.CartType)
         iName.Text = rominfo.Title
         ' Size name, then bank count on a second line; the label is 33 high to fit both.
         RomSizeValue.Text = RomNames(rominfo.romsize) & vbNewLine & Rosn(rominfo.romsize)

@@ -60,7 +60,7 @@ Partial Class frmmain
     Public WithEvents CheatCodesItem As System.Windows.Forms.MenuItem
     Public WithEvents AboutItem As System.Windows.Forms.MenuItem
     Friend WithEvents Picture1 As System.Windows.Forms.PictureBox
-    Public WithEvents Timer1 As System.Windows.Forms.Timer
+    Public WithEvents FpsTimer As System.Windows.Forms.Timer
     Friend WithEvents OpenFile As System.Windows.Forms.OpenFileDialog
     Friend WithEvents SaveFile As System.Windows.Forms.SaveFileDialog
     'NOTE: The following procedure is required by the Windows Form Designer
@@ -114,7 +114,7 @@ Partial Class frmmain
         Me.CheatCodesItem = New System.Windows.Forms.MenuItem
         Me.AboutItem = New System.Windows.Forms.MenuItem
         Me.Picture1 = New System.Windows.Forms.PictureBox
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        Me.FpsTimer = New System.Windows.Forms.Timer(Me.components)
         Me.OpenFile = New System.Windows.Forms.OpenFileDialog
         Me.SaveFile = New System.Windows.Forms.SaveFileDialog
         Me.SuspendLayout()
@@ -371,10 +371,10 @@ Partial Class frmmain
         Me.Picture1.TabStop = False
         Me.Picture1.Visible = False
         '
-        'Timer1
+        'FpsTimer
         '
-        Me.Timer1.Enabled = True
-        Me.Timer1.Interval = 1000
+        Me.FpsTimer.Enabled = True
+        Me.FpsTimer.Interval = 1000
         '
         'frmmain
         '

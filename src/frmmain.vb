@@ -46,7 +46,7 @@ Public Class frmmain
         Return Picture1.RectangleToScreen(Picture1.ClientRectangle)
     End Function
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FpsTimer.Tick
         ' DrawScreen counts every frame in FPS; fpsT keeps the count of a second ago.
         Text = "BasicBoy - " & (FPS - fpsT) & " FPS"
         fpsT = FPS
