@@ -114,63 +114,63 @@ Module Graphics
                 ' map row.
                 MapColumn = (MapColumn + 1) Mod 32
                 memptr = TileData + (tileptr) + (yoffset And 7) * 2
-                HighPlane = RAM(memptr + 1)(0)
-                LowPlane = RAM(memptr)(0)
+                MoveValue1 = RAM(memptr + 1)(0)
+                MoveValue2 = RAM(memptr)(0)
 
                 ' A tile starting at 0 to 152 fits whole, since 152 + 7 = 159. Any other tile gets
                 ' a bounds check per pixel.
                 If ScreenX > -1 And ScreenX < 153 Then
                     ' Bit 0 of each byte is the rightmost pixel, so pixels are filled from ScreenX
-                    ' + 7 back to ScreenX while both bytes shift right. HighPlane, the byte at
+                    ' + 7 back to ScreenX while both bytes shift right. MoveValue1, the byte at
                     ' memptr + 1, is the first colour-table index.
-                    vram(curline, ScreenX + 7) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 6) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 5) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 4) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 3) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 2) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 1) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    vram(curline, ScreenX + 7) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 6) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 5) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 4) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 3) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 2) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 1) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
                 Else
                     ' ScreenX is never below -7 here, since the background starts at minus the
                     ' fine scroll and the window at its position less 7. So ScreenX + 7 needs only
                     ' the upper check.
-                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -1 Then vram(curline, ScreenX) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -1 Then vram(curline, ScreenX) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
                 End If
                 ScreenX += 8
             Loop
@@ -198,56 +198,56 @@ Module Graphics
                 If TileData = &H8000 Then tileptr = RAM(tilemap)(0) * 16 _
                 Else tileptr = ((RAM(tilemap)(0) Xor &H80) * 16)
                 memptr = TileData + (tileptr) + ((yoffset And 7) * 2)
-                HighPlane = RAM(memptr + 1)(0)
-                LowPlane = RAM(memptr)(0)
+                MoveValue1 = RAM(memptr + 1)(0)
+                MoveValue2 = RAM(memptr)(0)
 
                 If ScreenX > -1 And ScreenX < 153 Then
-                    vram(curline, ScreenX + 7) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 6) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 5) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 4) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 3) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 2) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 1) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    vram(curline, ScreenX + 7) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 6) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 5) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 4) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 3) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 2) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 1) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
                     tilemap += 1
                 Else
-                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = colid2(0, HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -1 Then vram(curline, ScreenX) = colid2(0, HighPlane And 1, LowPlane And 1)
+                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -1 Then vram(curline, ScreenX) = colid2(0, MoveValue1 And 1, MoveValue2 And 1)
                     tilemap += 1
                 End If
                 ScreenX += 8
@@ -297,67 +297,67 @@ Module Graphics
                     ' MirrorBuffer reverses both bytes for a sideways flip, while pixels are still
                     ' written from ScreenX + 7 downward.
                     If SpriteFlipX Then
-                        HighPlane = MirrorBuffer(RAM(memptr + 1)(TileBank))
-                        LowPlane = MirrorBuffer(RAM(memptr)(TileBank))
+                        MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                        MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
                     Else
-                        HighPlane = RAM(memptr + 1)(TileBank)
-                        LowPlane = RAM(memptr)(TileBank)
+                        MoveValue1 = RAM(memptr + 1)(TileBank)
+                        MoveValue2 = RAM(memptr)(TileBank)
                     End If
 
                     ' colidx is only tested for zero, and a zero pixel is transparent and leaves
                     ' what is already drawn.
                     If TCol = 0 Then
                         'Don't check transparency
-                        If ScreenX < 153 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 7) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 6) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 5) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 4) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 3) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 2) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 1) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -1 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        If ScreenX < 153 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 7) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -7 And ScreenX < 154 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 6) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -6 And ScreenX < 155 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 5) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -5 And ScreenX < 156 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 4) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -4 And ScreenX < 157 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 3) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -3 And ScreenX < 158 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 2) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -2 And ScreenX < 159 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 1) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                     Else
                         'Check transparency
                         BackgroundColor0 = colid2(0, 0, 0)
                         ' Behind-background pixels are decided by the colour already in vram, so
                         ' any background index drawn in the same shade as index 0 also lets the
                         ' sprite show.
-                        If ScreenX < 153 Then If vram(curline, ScreenX + 7) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 7) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If vram(curline, ScreenX + 6) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 6) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If vram(curline, ScreenX + 5) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 5) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If vram(curline, ScreenX + 4) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 4) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If vram(curline, ScreenX + 3) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 3) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If vram(curline, ScreenX + 2) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 2) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If vram(curline, ScreenX + 1) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 1) = colid2(spat, HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -1 Then If vram(curline, ScreenX) = BackgroundColor0 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX) = colid2(spat, HighPlane And 1, LowPlane And 1)
+                        If ScreenX < 153 Then If vram(curline, ScreenX + 7) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 7) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -7 And ScreenX < 154 Then If vram(curline, ScreenX + 6) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 6) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -6 And ScreenX < 155 Then If vram(curline, ScreenX + 5) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 5) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -5 And ScreenX < 156 Then If vram(curline, ScreenX + 4) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 4) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -4 And ScreenX < 157 Then If vram(curline, ScreenX + 3) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 3) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -3 And ScreenX < 158 Then If vram(curline, ScreenX + 2) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 2) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -2 And ScreenX < 159 Then If vram(curline, ScreenX + 1) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 1) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -1 Then If vram(curline, ScreenX) = BackgroundColor0 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = colid2(spat, MoveValue1 And 1, MoveValue2 And 1)
                     End If
 
                 End If
@@ -434,61 +434,61 @@ Module Graphics
                     memptr = TileData + (tileptr) + ((yoffset And 7) * 2)
                 End If
                 If FlipX Then
-                    HighPlane = MirrorBuffer(RAM(memptr + 1)(TileBank))
-                    LowPlane = MirrorBuffer(RAM(memptr)(TileBank))
+                    MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                    MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
                 Else
-                    HighPlane = RAM(memptr + 1)(TileBank)
-                    LowPlane = RAM(memptr)(TileBank)
+                    MoveValue1 = RAM(memptr + 1)(TileBank)
+                    MoveValue2 = RAM(memptr)(TileBank)
                 End If
 
                 MapColumn = (MapColumn + 1) Mod 32
 
                 If ScreenX > -1 And ScreenX < 153 Then
-                    vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
+                    vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                 Else
-                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -1 Then vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
+                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -1 Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                 End If
                 ScreenX += 8
             Loop
@@ -527,59 +527,59 @@ Module Graphics
                     memptr = TileData + (tileptr) + (yoffset * 2)
                 End If
                 If FlipX Then
-                    HighPlane = MirrorBuffer(RAM(memptr + 1)(TileBank))
-                    LowPlane = MirrorBuffer(RAM(memptr)(TileBank))
+                    MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                    MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
                 Else
-                    HighPlane = RAM(memptr + 1)(TileBank)
-                    LowPlane = RAM(memptr)(TileBank)
+                    MoveValue1 = RAM(memptr + 1)(TileBank)
+                    MoveValue2 = RAM(memptr)(TileBank)
                 End If
 
                 If ScreenX > -1 And ScreenX < 153 Then
-                    vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
+                    vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                 Else
-                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
-                    HighPlane = HighPlane \ 2
-                    LowPlane = LowPlane \ 2
-                    If ScreenX > -1 Then vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
+                    If ScreenX < 153 Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -7 And ScreenX < 154 Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -6 And ScreenX < 155 Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -5 And ScreenX < 156 Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -4 And ScreenX < 157 Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -3 And ScreenX < 158 Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -2 And ScreenX < 159 Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                    MoveValue1 = MoveValue1 \ 2
+                    MoveValue2 = MoveValue2 \ 2
+                    If ScreenX > -1 Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                 End If
                 tilemap += 1
                 ScreenX += 8
@@ -617,62 +617,62 @@ Module Graphics
                         memptr = memptr + ((curline - ScreenY) * 2)
                     End If
                     If SpriteFlipX Then
-                        HighPlane = MirrorBuffer(RAM(memptr + 1)(TileBank))
-                        LowPlane = MirrorBuffer(RAM(memptr)(TileBank))
+                        MoveValue1 = MirrorBuffer(RAM(memptr + 1)(TileBank))
+                        MoveValue2 = MirrorBuffer(RAM(memptr)(TileBank))
                     Else
-                        HighPlane = RAM(memptr + 1)(TileBank)
-                        LowPlane = RAM(memptr)(TileBank)
+                        MoveValue1 = RAM(memptr + 1)(TileBank)
+                        MoveValue2 = RAM(memptr)(TileBank)
                     End If
 
                     'Check transparency-based draw method
                     If TCol = 0 Then
                         'Don't check transparency
-                        If ScreenX < 153 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -1 Then If colidx(HighPlane And 1, LowPlane And 1) Then vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
+                        If ScreenX < 153 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -7 And ScreenX < 154 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -6 And ScreenX < 155 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -5 And ScreenX < 156 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -4 And ScreenX < 157 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -3 And ScreenX < 158 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -2 And ScreenX < 159 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                     Else
                         'Check transparency
-                        If ScreenX < 153 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 7) = TileColor0((ScreenX + 7) \ 8) Then vram(curline, ScreenX + 7) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -7 And ScreenX < 154 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 6) = TileColor0((ScreenX + 6) \ 8) Then vram(curline, ScreenX + 6) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -6 And ScreenX < 155 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 5) = TileColor0((ScreenX + 5) \ 8) Then vram(curline, ScreenX + 5) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -5 And ScreenX < 156 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 4) = TileColor0((ScreenX + 4) \ 8) Then vram(curline, ScreenX + 4) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -4 And ScreenX < 157 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 3) = TileColor0((ScreenX + 3) \ 8) Then vram(curline, ScreenX + 3) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -3 And ScreenX < 158 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 2) = TileColor0((ScreenX + 2) \ 8) Then vram(curline, ScreenX + 2) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -2 And ScreenX < 159 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX + 1) = TileColor0((ScreenX + 1) \ 8) Then vram(curline, ScreenX + 1) = ccid(HighPlane And 1, LowPlane And 1)
-                        HighPlane = HighPlane \ 2
-                        LowPlane = LowPlane \ 2
-                        If ScreenX > -1 Then If colidx(HighPlane And 1, LowPlane And 1) Then If vram(curline, ScreenX) = TileColor0(ScreenX \ 8) Then vram(curline, ScreenX) = ccid(HighPlane And 1, LowPlane And 1)
+                        If ScreenX < 153 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 7) = TileColor0((ScreenX + 7) \ 8) Then vram(curline, ScreenX + 7) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -7 And ScreenX < 154 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 6) = TileColor0((ScreenX + 6) \ 8) Then vram(curline, ScreenX + 6) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -6 And ScreenX < 155 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 5) = TileColor0((ScreenX + 5) \ 8) Then vram(curline, ScreenX + 5) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -5 And ScreenX < 156 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 4) = TileColor0((ScreenX + 4) \ 8) Then vram(curline, ScreenX + 4) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -4 And ScreenX < 157 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 3) = TileColor0((ScreenX + 3) \ 8) Then vram(curline, ScreenX + 3) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -3 And ScreenX < 158 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 2) = TileColor0((ScreenX + 2) \ 8) Then vram(curline, ScreenX + 2) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -2 And ScreenX < 159 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX + 1) = TileColor0((ScreenX + 1) \ 8) Then vram(curline, ScreenX + 1) = ccid(MoveValue1 And 1, MoveValue2 And 1)
+                        MoveValue1 = MoveValue1 \ 2
+                        MoveValue2 = MoveValue2 \ 2
+                        If ScreenX > -1 Then If colidx(MoveValue1 And 1, MoveValue2 And 1) Then If vram(curline, ScreenX) = TileColor0(ScreenX \ 8) Then vram(curline, ScreenX) = ccid(MoveValue1 And 1, MoveValue2 And 1)
                     End If
 
                 End If

@@ -88,7 +88,7 @@ Public destH As Integer, destW As Integer, desthimg As Integer, desthdc As IntPt
 ''' </summary>
 Public vram(0 To 143, 0 To 159) As Short
 Public MirrorBuffer(0 To 255) As Byte
-Public HighPlane As Byte, LowPlane As Byte
+Public MoveValue1 As Byte, MoveValue2 As Byte
 Public SpriteFlipX As Boolean
 Public BackgroundColor0 As Integer, tiletmp As Integer, MapColumn As Integer, MapRow As Integer, TileX As Integer, XRatio As Integer
 Public DrawHeight As Integer, tobj As Integer, TargetDc As Integer, DrawWidth As Integer
